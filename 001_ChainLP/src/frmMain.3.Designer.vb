@@ -1,0 +1,69 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+
+    Friend WithEvents mnuHelpIndex As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpAbout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditPrev As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditNext As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents HelpProvider1 As System.Windows.Forms.HelpProvider
+    Friend WithEvents pnlEditor As System.Windows.Forms.Panel
+    Friend WithEvents mnuLang As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuLangDefault As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuLangNippon As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuLangEnglish As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuResolution As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuResolutionAdd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents btnNext As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents btnPrev As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents btnStop As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents ToolStripProgressBar1 As System.Windows.Forms.ToolStripProgressBar
+
+    Friend WithEvents numGamma As System.Windows.Forms.NumericUpDown
+    Friend WithEvents chkGamma As System.Windows.Forms.CheckBox
+    Friend WithEvents btnChangeTitle As System.Windows.Forms.Button
+    Friend WithEvents chkSharp As System.Windows.Forms.CheckBox
+    Friend WithEvents ToolStripMenuItem5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuOutlie As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDocInfo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuThumnail As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuChangeTitle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents pnlThumb As System.Windows.Forms.Panel
+    Friend WithEvents mnuThumb As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuThumbPage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuThumbClip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuThumbFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuThumnail2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents labMessage As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents cmdAnaPrio As System.Windows.Forms.ComboBox
+    Friend WithEvents pnlDir As System.Windows.Forms.Panel
+    Friend WithEvents btnBold As System.Windows.Forms.Button
+    Friend WithEvents mnuSaveProject As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuLoadProject As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents chkBatch As System.Windows.Forms.CheckBox
+    Friend WithEvents mnuTool As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolLRF As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPriority As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPriorityIdle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPriorityBelowNormal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPriorityNormal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPriorityAboveNormal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPriorityHigh As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSortPathFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuToolAozora As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuThumbAmazon As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmbSelNum As System.Windows.Forms.ComboBox
+    Friend WithEvents cmb2in1 As System.Windows.Forms.ComboBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents chkPreSpace As System.Windows.Forms.CheckBox
+    Friend WithEvents mnuFilePdf As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolPixelMap As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem11 As System.Windows.Forms.ToolStripSeparator
+End Class

@@ -1,0 +1,4 @@
+Partial Class frmSetting
+    Inherits System.Windows.Forms.Form
+
+End Class
