@@ -503,11 +503,11 @@ Public Class Arc
     Public Shared Function Melt(ByVal ArcMode As eArcMode, ByVal hwnd As IntPtr, ByVal szCmdLine As String, ByVal szOutput As String, dwSize As Int32) As Integer
         Select Case ArcMode
             Case Arc.eArcMode.Lha
-                Return Unlha.bo(hwnd, szCmdLine, szOutput, dwSize)
+                Return Unlha.UnlhaCommand(hwnd, szCmdLine, szOutput, dwSize)
             Case Arc.eArcMode.Zip
                 Return Unzip.UnZip(hwnd, szCmdLine, szOutput, dwSize)
             Case Arc.eArcMode.SevenZip
-                Return SevenZip.bn(hwnd, szCmdLine, szOutput, dwSize)
+                Return SevenZip.SevenZipCommand(hwnd, szCmdLine, szOutput, dwSize)
             Case Arc.eArcMode.Rar
                 Return Unrar.UnrarCommand(hwnd, szCmdLine, szOutput, dwSize)
         End Select
@@ -519,11 +519,11 @@ Public Class Arc
     Public Shared Function Compress(ByVal ArcMode As eArcMode, ByVal hwnd As IntPtr, ByVal szCmdLine As String, ByVal szOutput As String, dwSize As Int32) As Integer
         Select Case ArcMode
             Case Arc.eArcMode.Lha
-                Return Unlha.bo(hwnd, szCmdLine, szOutput, dwSize)
+                Return Unlha.UnlhaCommand(hwnd, szCmdLine, szOutput, dwSize)
             Case Arc.eArcMode.Zip
                 Return ZipJ.Zip(hwnd, szCmdLine, szOutput, dwSize)
             Case Arc.eArcMode.SevenZip
-                Return SevenZip.bn(hwnd, szCmdLine, szOutput, dwSize)
+                Return SevenZip.SevenZipCommand(hwnd, szCmdLine, szOutput, dwSize)
             Case Arc.eArcMode.Rar
                 Return Unrar.UnrarCommand(hwnd, szCmdLine, szOutput, dwSize)
         End Select
@@ -533,11 +533,11 @@ Public Class Arc
         Dim names As ZIPnames
         Select Case ArcMode
             Case Arc.eArcMode.Lha
-                Return Unlha.bo(hwnd, szCmdLine, szOutput, dwSize)
+                Return Unlha.UnlhaCommand(hwnd, szCmdLine, szOutput, dwSize)
             Case Arc.eArcMode.Zip
                 Return ZipE.ZpArchive(hwnd, szCmdLine, names)
             Case Arc.eArcMode.SevenZip
-                Return SevenZip.bn(hwnd, szCmdLine, szOutput, dwSize)
+                Return SevenZip.SevenZipCommand(hwnd, szCmdLine, szOutput, dwSize)
             Case Arc.eArcMode.Rar
                 Return Unrar.UnrarCommand(hwnd, szCmdLine, szOutput, dwSize)
         End Select

@@ -297,7 +297,7 @@ Partial Public Class CAozora
                 AoOutputFile = fileInfo.BaseFilename
                 ' Output goes to a randomly named temp file first. AoOutputFile only keeps the
                 ' base name for later.
-                AoTempFile = g.YenMark(System.IO.Path.GetTempPath) & System.IO.Path.GetRandomFileName
+                AoTempFile = Global.ChainLP.g.YenMark(System.IO.Path.GetTempPath) & System.IO.Path.GetRandomFileName
                 AoFn = New FileStream(AoTempFile, FileMode.Create)
             Catch ex As Exception
                 ' doc is cleared so a failed start leaves no half-built document.
@@ -314,26 +314,26 @@ Partial Public Class CAozora
             Select Case frmMain.strPdfVersion
                 Case "1.2"
                     'Note that PDF_Version is an element of PdfWriter class, not the Document class
-                    writer.SetPdfVersion(iTextSharp.text.pdf.PdfWriter.PDF_VERSION_1_2)
+                    writer.SetPdfVersion(New iTextSharp.text.pdf.PdfName("1.2"))
                     writer.PdfVersion = CChar("2")
                 Case "1.3"
-                    writer.SetPdfVersion(iTextSharp.text.pdf.PdfWriter.PDF_VERSION_1_3)
+                    writer.SetPdfVersion(New iTextSharp.text.pdf.PdfName("1.3"))
                     writer.PdfVersion = CChar("3")
                 Case "1.4"
-                    writer.SetPdfVersion(iTextSharp.text.pdf.PdfWriter.PDF_VERSION_1_4)
+                    writer.SetPdfVersion(New iTextSharp.text.pdf.PdfName("1.4"))
                     writer.PdfVersion = CChar("4")
                 Case "1.5"
-                    writer.SetPdfVersion(iTextSharp.text.pdf.PdfWriter.PDF_VERSION_1_5)
+                    writer.SetPdfVersion(New iTextSharp.text.pdf.PdfName("1.5"))
                     writer.PdfVersion = CChar("5")
                 Case "1.6"
-                    writer.SetPdfVersion(iTextSharp.text.pdf.PdfWriter.PDF_VERSION_1_6)
+                    writer.SetPdfVersion(New iTextSharp.text.pdf.PdfName("1.6"))
                     writer.PdfVersion = CChar("6")
                 Case "1.7"
-                    writer.SetPdfVersion(iTextSharp.text.pdf.PdfWriter.PDF_VERSION_1_7)
+                    writer.SetPdfVersion(New iTextSharp.text.pdf.PdfName("1.7"))
                     writer.PdfVersion = CChar("7")
                 ' An unrecognised version string falls back to 1.4.
                 Case Else
-                    writer.SetPdfVersion(iTextSharp.text.pdf.PdfWriter.PDF_VERSION_1_4)
+                    writer.SetPdfVersion(New iTextSharp.text.pdf.PdfName("1.4"))
                     writer.PdfVersion = CChar("4")
             End Select
 
@@ -358,7 +358,7 @@ Partial Public Class CAozora
             For i = 0 To 3
                 Try
                     '1.5.1 SJIS -> Identity-H
-                    bf(i) = iTextSharp.text.pdf.BaseFont.CreateFont(g.YenMark(g.GetFontsPath) & AoFontfile(i), "Identity-H", True)
+                    bf(i) = iTextSharp.text.pdf.BaseFont.CreateFont(Global.ChainLP.g.YenMark(Global.ChainLP.g.GetFontsPath) & AoFontfile(i), "Identity-H", True)
                 Catch ex As Exception
                     AoMsg = ex.Message.ToString
                     ' The temp stream is closed so the file is not left held open after a font

@@ -206,9 +206,9 @@ Partial Public Class CAozora
                     ' The JPEG choice tests src's size, so an image 16 pixels or smaller on either
                     ' side is never JPEG-compressed, even after enlargement.
                     If (AoImageJpeg = True And src.Width > 16 And src.Height > 16) Then
-                        img = iTextSharp.text.Image.GetInstance(b2, Imaging.ImageFormat.Jpeg)
+                        img = iTextSharp.text.Image.GetInstance(AoImageBytes(b2, Imaging.ImageFormat.Jpeg))
                     Else
-                        img = iTextSharp.text.Image.GetInstance(b2, iTextSharp.text.Color.WHITE)
+                        img = iTextSharp.text.Image.GetInstance(AoImageBytes(b2, Imaging.ImageFormat.Png))
                     End If
                     '位置とサイズを指定する
                     img.SetAbsolutePosition(descRect.X * AoPdfZoom, (aoHeight - descRect.Y - descRect.Height) * AoPdfZoom)
@@ -219,9 +219,9 @@ Partial Public Class CAozora
                 Else
                     Dim img As Object
                     If (AoImageJpeg = True And src.Width > 16 And src.Height > 16) Then
-                        img = iTextSharp.text.Image.GetInstance(src, Imaging.ImageFormat.Jpeg)
+                        img = iTextSharp.text.Image.GetInstance(AoImageBytes(src, Imaging.ImageFormat.Jpeg))
                     Else
-                        img = iTextSharp.text.Image.GetInstance(src, iTextSharp.text.Color.WHITE)
+                        img = iTextSharp.text.Image.GetInstance(AoImageBytes(src, Imaging.ImageFormat.Png))
                     End If
                     '位置とサイズを指定する
                     img.SetAbsolutePosition(descRect.X * AoPdfZoom, (aoHeight - descRect.Y - descRect.Height) * AoPdfZoom)
@@ -465,6 +465,16 @@ Partial Public Class CAozora
             ''' PDFファイル書き込み時のフォントとフォントサイズを設定する
             ''' </summary>
             ''' <param name="fnt">設定するフォントデータ</param>
+            ''' <summary>
+            ''' 画像をPDFに埋め込むバイト列に
+            ''' </summary>
+            Private Shared Function AoImageBytes(ByVal img As Bitmap, ByVal fmt As Imaging.ImageFormat) As Byte()
+                Using ms As New MemoryStream
+                    img.Save(ms, fmt)
+                    Return ms.ToArray
+                End Using
+            End Function
+
             Private Shared Sub AoSetFontAndSize(ByVal fnt As Font)
                 Dim m As Single = CSng(fnt.Size * 1.333)
                 ' bf must hold a font at index iAoBfMode. The size is m scaled by AoPdfZoom, so

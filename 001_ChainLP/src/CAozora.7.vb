@@ -350,11 +350,11 @@ Partial Public Class CAozora
             End If
             ' Tries the name as given, then narrowed, then that narrowed form widened again; the
             ' last differs from the input when the input mixed widths.
-            Dim newGaijiText As String = g.StrConvEX(gaijiText, VbStrConv.Narrow)
+            Dim newGaijiText As String = Global.ChainLP.g.StrConvEX(gaijiText, VbStrConv.Narrow)
             If gaijiTable.Table.ContainsKey(newGaijiText) Then
                 Return gaijiTable.Table(newGaijiText)
             End If
-            newGaijiText = g.StrConvEX(newGaijiText, VbStrConv.Wide)
+            newGaijiText = Global.ChainLP.g.StrConvEX(newGaijiText, VbStrConv.Wide)
             If gaijiTable.Table.ContainsKey(newGaijiText) Then
                 Return gaijiTable.Table(newGaijiText)
             End If

@@ -124,11 +124,11 @@ ContinueChk0:
                     Dim fs As FileStream = Nothing
                     Try
                         ' Figure paths are resolved relative to the folder of OpenPath.
-                        Dim schk As String = g.YenMark(IO.Path.GetDirectoryName(OpenPath)) & sPictureFile
+                        Dim schk As String = Global.ChainLP.g.YenMark(IO.Path.GetDirectoryName(OpenPath)) & sPictureFile
                         If File.Exists(schk) = True Then
-                            fs = New FileStream(g.YenMark(Path.GetDirectoryName(OpenPath)) & sPictureFile, FileMode.Open, FileAccess.Read)
+                            fs = New FileStream(Global.ChainLP.g.YenMark(Path.GetDirectoryName(OpenPath)) & sPictureFile, FileMode.Open, FileAccess.Read)
                         Else
-                            If g.EN Then
+                            If Global.ChainLP.g.EN Then
                                 System.Console.WriteLine("Figure-file not found=" & sPictureFile)
                             Else
                                 System.Console.WriteLine("画像なしー=" & sPictureFile)
@@ -136,7 +136,7 @@ ContinueChk0:
                             Return Nothing
                         End If
                     Catch ex As Exception
-                        If g.EN Then
+                        If Global.ChainLP.g.EN Then
                             System.Console.WriteLine("Figure-file read error=" & sPictureFile)
                         Else
                             System.Console.WriteLine("画像読み込みエラー=" & sPictureFile)
@@ -161,7 +161,7 @@ ContinueChk0:
 
                     If fMem Is Nothing Then
                         bmp = Nothing
-                        If g.EN Then
+                        If Global.ChainLP.g.EN Then
                             System.Console.WriteLine("Figure-file unarc error=" & sPictureFile)
                         Else
                             System.Console.WriteLine("画像解凍エラー=" & sPictureFile)
@@ -171,7 +171,7 @@ ContinueChk0:
                         Try
                             bmp = Image.FromStream(ms)
                         Catch ex As Exception
-                            If g.EN Then
+                            If Global.ChainLP.g.EN Then
                                 System.Console.WriteLine("Figure-file read error=" & sPictureFile)
                             Else
                                 System.Console.WriteLine("画像読み込みエラー=" & sPictureFile)

@@ -44,9 +44,9 @@ Partial Public Class CAozora
             Dim sf As New StringFormat(StringFormatFlags.DirectionVertical)
             ' Only slot 0 is used. It holds the merged rectangles of boxed characters, not ruby
             ' text.
-            Dim rubilist(0 To 0) As ArrayList
-            For i = 0 To rubilist.Length - 1
-                rubilist(i) = New ArrayList
+            Dim boxlist(0 To 0) As ArrayList
+            For i = 0 To boxlist.Length - 1
+                boxlist(i) = New ArrayList
             Next i
             ' Nine lists, one per line mode 1 to 9, indexed as mode minus one.
             Dim linelist(0 To 9 - 1) As ArrayList
@@ -718,7 +718,7 @@ Partial Public Class CAozora
                         dText = Rectangle.FromLTRB(driveMoji.cur.X, driveMoji.cur.Y, driveMoji.cur.X + cWidth - 1, driveMoji.cur.Y + cHeight - 1)
                     End If
                     '文字矩形のリストに追加
-                    Dim lst As ArrayList = rubilist(0)
+                    Dim lst As ArrayList = boxlist(0)
                     If lst.Count = 0 Then
                         lst.Add(dText)
                     Else
@@ -862,7 +862,7 @@ Partial Public Class CAozora
                 ' past the current group starts a new group, and the old group is drawn first.
                 ' With width 40 and skip 10 that distance is (40 + 10) * 2 = 100 px. Horizontal
                 ' text does the same with two lines downward.
-                Dim lst As ArrayList = rubilist(k)
+                Dim lst As ArrayList = boxlist(k)
                 Dim pt0 As Point = Point.Empty
                 Dim pt1 As Point = Point.Empty
                 For Each item As Rectangle In lst

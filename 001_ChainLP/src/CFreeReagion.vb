@@ -10,6 +10,10 @@ Public Class CFreeReagion
     Public Sub New(ByVal Rect As Rectangle)
         Me.Rect = Rect
     End Sub
+
+    Public Sub New(ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer)
+        Me.Rect = New Rectangle(x, y, w, h)
+    End Sub
 End Class
 
 Public Class CComicLine

@@ -101,6 +101,15 @@ Partial Public Class CAozora
 		Public RubiStart As Integer
 		Public RubiEnd As Integer
 
+        Public Sub New(ByVal s As String, ByVal cur As Point, ByVal bZen As Boolean)
+            Me.s = s
+            Me.cur = cur
+            Me.bZen = bZen
+            bTate = True
+            RubiStart = -1
+            RubiEnd = -1
+        End Sub
+
         ''' <summary>
         ''' Every field is a value type or a string, so the memberwise copy shares nothing mutable
         ''' with the original.

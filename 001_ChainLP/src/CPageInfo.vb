@@ -1,5 +1,20 @@
 Partial Public Class CAozora
     Partial Public Class CPageInfo
+
+        Public Sub New(ByVal parent As CAozora)
+            Me.Parent = parent
+            MojiList = New ArrayList
+            RubiList = New ArrayList
+            If chkNum Is Nothing Then
+                chkNum = Split("0,1,2,3,4,5,6,7,8,9,０,１,２,３,４,５,６,７,８,９,〇,一,二,三,四,五,六,七,八,九,十", ",")
+                chkRoma = Split("Ⅰ,Ⅱ,Ⅲ,Ⅳ,Ⅴ,Ⅵ,Ⅶ,Ⅷ,Ⅸ,Ⅹ,Ⅺ,Ⅻ,ⅰ,ⅱ,ⅲ,ⅳ,ⅴ,ⅵ,ⅶ,ⅷ,ⅸ,ⅹ", ",")
+                chkKigo = Split("＝,≠,≒,＜,＞,≦,≧,→,←,⇒,⇔,～,〜,…,‥", ",")
+            End If
+            If AoFontfile Is Nothing Then
+                ReDim AoFontfile(3)
+                ReDim bf(3)
+            End If
+        End Sub
         ''' <summary>しおりタイプ</summary>
         Public Enum eAozoraOutlineMode
             ''' <summary>親子構造</summary>

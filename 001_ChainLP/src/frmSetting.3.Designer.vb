@@ -1450,14 +1450,14 @@ Partial Class frmSetting
     Friend WithEvents numOutlineLimit As System.Windows.Forms.NumericUpDown
     Friend WithEvents numOutlineNum As System.Windows.Forms.NumericUpDown
     Friend WithEvents GroupBox33 As System.Windows.Forms.GroupBox
-    Friend WithEvents txtYohakuU As System.Windows.Forms.TextBox
+    Friend WithEvents txtYohakuU As System.Windows.Forms.NumericUpDown
     Friend WithEvents numSkipHeight As System.Windows.Forms.NumericUpDown
     Friend WithEvents Label20 As System.Windows.Forms.Label
-    Friend WithEvents txtYohakuD As System.Windows.Forms.TextBox
+    Friend WithEvents txtYohakuD As System.Windows.Forms.NumericUpDown
     Friend WithEvents Label24 As System.Windows.Forms.Label
-    Friend WithEvents txtYohakuL As System.Windows.Forms.TextBox
+    Friend WithEvents txtYohakuL As System.Windows.Forms.NumericUpDown
     Friend WithEvents numSkipWidth As System.Windows.Forms.NumericUpDown
-    Friend WithEvents txtYohakuR As System.Windows.Forms.TextBox
+    Friend WithEvents txtYohakuR As System.Windows.Forms.NumericUpDown
     Friend WithEvents Label21 As System.Windows.Forms.Label
     Friend WithEvents chkAccentTag As System.Windows.Forms.CheckBox
     Friend WithEvents chkFigNewPage As System.Windows.Forms.CheckBox
