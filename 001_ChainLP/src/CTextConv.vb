@@ -11,7 +11,7 @@ Public Class CTextConv
     ''' 括弧とその中身を除去する。bVolumeのときは(1)や(上)などの巻数は括弧だけ除く
     ''' </summary>
     Public Shared Function TrimKakko(ByVal s As String, ByVal bVolume As Boolean) As String
-        Dim pat As String = "[" & Regex.Escape(KakkoS) & "]([^" & Regex.Escape(KakkoS & KakkoE) & "]*)[" & Regex.Escape(KakkoE) & "]"
+        Dim pat As String = "[" & EscapeChars(KakkoS) & "]([^" & EscapeChars(KakkoS & KakkoE) & "]*)[" & EscapeChars(KakkoE) & "]"
         Dim ret As String = Regex.Replace(s, pat, Function(m As Match)
                                                       If bVolume AndAlso Regex.IsMatch(m.Groups(1).Value, "^[0-9０-９一二三四五六七八九十上中下前後編巻第]+$") Then
                                                           Return " " & m.Groups(1).Value & " "
@@ -19,6 +19,10 @@ Public Class CTextConv
                                                       Return " "
                                                   End Function)
         Return TrimDoubleSpace(ret)
+    End Function
+
+    Private Shared Function EscapeChars(ByVal s As String) As String
+        Return String.Concat(s.Select(Function(c) "\" & c))
     End Function
 
     ''' <summary>

@@ -7,6 +7,7 @@
 #include <archive_entry.h>
 #include <ctype.h>
 #include <dirent.h>
+#include <fcntl.h>
 #include <locale.h>
 #include <pthread.h>
 #include <spawn.h>
@@ -74,11 +75,18 @@ static struct archive *rd(const char *f)
 	struct archive *a = archive_read_new();
 	archive_read_support_filter_all(a);
 	archive_read_support_format_all(a);
+	archive_read_set_options(a, "hdrcharset=CP932"); /* names without a UTF-8 mark: the Windows ANSI page */
 	char *p = strdup(f);
 	slash(p);
 	if (archive_read_open_filename(a, p, 65536) != ARCHIVE_OK) { archive_read_free(a); a = NULL; }
 	free(p);
 	return a;
+}
+
+static const char *nm(struct archive_entry *e)
+{
+	const char *n = archive_entry_pathname(e);
+	return n ? n : "";
 }
 
 static int next(struct archive *a, struct archive_entry **e)
@@ -90,7 +98,7 @@ static int next(struct archive *a, struct archive_entry **e)
 static int wanted(Cmd *c, int from, struct archive_entry *e) /* entry matches arg[from..] */
 {
 	char n[1024];
-	snprintf(n, sizeof n, "%s", archive_entry_pathname(e));
+	snprintf(n, sizeof n, "%s", nm(e));
 	slash(n);
 	for (int i = from; i < c->narg; i++) if (match(c->arg[i], n)) return 1;
 	return from >= c->narg;
@@ -132,12 +140,12 @@ static intptr_t open_list(const char *f)
 		localtime_r(&t, &tm);
 		x->wDate = (tm.tm_year - 80) << 9 | (tm.tm_mon + 1) << 5 | tm.tm_mday;
 		x->wTime = tm.tm_hour << 11 | tm.tm_min << 5 | tm.tm_sec / 2;
-		snprintf(x->szFileName, sizeof x->szFileName, "%s", archive_entry_pathname(e));
+		snprintf(x->szFileName, sizeof x->szFileName, "%s", nm(e));
 	}
 	archive_read_free(a);
 	intptr_t h = 0;
 	pthread_mutex_lock(&hm);
-	if (r == ARCHIVE_EOF || l->n)
+	if (r == ARCHIVE_EOF) /* a damaged archive does not open */
 		for (h = 1; h < 64 && H[h]; h++);
 	if (h >= 64) h = 0;
 	if (h) H[h] = l;
@@ -200,7 +208,7 @@ static int extract_dir(Cmd *c)
 	while (!rc && next(a, &e)) {
 		if (!wanted(c, 2, e)) continue;
 		char p[4096];
-		snprintf(p, sizeof p, "%s/%s", c->arg[1], archive_entry_pathname(e));
+		snprintf(p, sizeof p, "%s/%s", c->arg[1], nm(e));
 		archive_entry_set_pathname(e, p);
 		rc = archive_read_extract(a, e, ARCHIVE_EXTRACT_TIME | ARCHIVE_EXTRACT_SECURE_NODOTDOT |
 		     ARCHIVE_EXTRACT_SECURE_SYMLINKS) < ARCHIVE_WARN;
@@ -290,9 +298,9 @@ static int write_arc(const char *arc, int zip, const char *lvl, Files *l)
 	if (!rc && access(arc, F_OK) == 0) {
 		int x;
 		if (!(r = rd(arc))) rc = 1;
-		while (!rc && (x = archive_read_next_header(r, &e)) >= ARCHIVE_WARN) {
+		while (!rc && ((x = archive_read_next_header(r, &e)) == ARCHIVE_OK || x == ARCHIVE_WARN)) {
 			int j;
-			for (j = 0; j < l->n && strcmp(l->f[j].name, archive_entry_pathname(e)); j++);
+			for (j = 0; j < l->n && strcmp(l->f[j].name, nm(e)); j++);
 			if (j < l->n) { rc = addfile(w, &l->f[j]); continue; }
 			rc = archive_write_header(w, e) < ARCHIVE_WARN;
 			char b[65536];
@@ -359,12 +367,20 @@ static int lzh_mem(const char *cmd, const unsigned char *buf, uint32_t size)
 	snprintf(f, sizeof f, "%s/%s", dir, n);
 	FILE *fp = fopen(f, "wb");
 	if (fp && fwrite(buf, 1, size, fp) == size && !fclose(fp)) {
-		char *av[] = {"jlha", lv && *lv == '0' ? "aqz" : "aq", arc, (char *)n, NULL};
+		/* UTF-8 file names in, Shift_JIS names (as UNLHA32) in the archive */
+		char *av[] = {"jlha", lv && *lv == '0' ? "aqz" : "aq", arc, (char *)n, NULL}, *ev[256];
+		int k = 0;
+		for (char **p = environ; *p && k < 253; p++)
+			if (strncmp(*p, "LC_ALL=", 7) && strncmp(*p, "JAVA_TOOL_OPTIONS=", 18)) ev[k++] = *p;
+		ev[k++] = "LC_ALL=C.UTF-8";
+		ev[k++] = "JAVA_TOOL_OPTIONS=-Duser.language=ja";
+		ev[k] = NULL;
 		posix_spawn_file_actions_t fa;
 		pid_t pid;
 		posix_spawn_file_actions_init(&fa);
 		posix_spawn_file_actions_addchdir_np(&fa, dir);
-		if (!posix_spawnp(&pid, "jlha", &fa, NULL, av, environ)) { waitpid(pid, NULL, 0); ran = 1; }
+		posix_spawn_file_actions_addopen(&fa, 2, "/dev/null", O_WRONLY, 0);
+		if (!posix_spawnp(&pid, "jlha", &fa, NULL, av, ev)) { waitpid(pid, NULL, 0); ran = 1; }
 		posix_spawn_file_actions_destroy(&fa);
 	} else if (fp) fclose(fp);
 	unlink(f);
@@ -374,7 +390,7 @@ static int lzh_mem(const char *cmd, const unsigned char *buf, uint32_t size)
 	struct archive_entry *e;
 	if (a) {
 		while (rc && next(a, &e))
-			rc = strcmp(archive_entry_pathname(e), n) || archive_entry_size(e) != size;
+			rc = strcmp(nm(e), n) || archive_entry_size(e) != size;
 		archive_read_free(a);
 	}
 	free(c.buf);
