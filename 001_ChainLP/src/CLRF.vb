@@ -48,7 +48,7 @@ Public Class CLRF
         Catch ex As Exception
             Return False
         End Try
-        FileName = filename
+        Me.FileName = filename
         bw = New BinaryWriter(fs)
         bw.Write(&H460052004CUL) '"LRF"
         bw.Write(CUShort(1000)) 'Version

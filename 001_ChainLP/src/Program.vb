@@ -8,15 +8,64 @@ Imports System.Threading
 Public Class Program
     ''' <summary>
     ''' ChainLP.exe [ファイル|フォルダ|プロジェクト.clp]
+    ''' ChainLP.exe 入力 出力 書名 書名読み 著者 著者読み プロファイル text|graphics (バッチ)
     ''' </summary>
     <STAThread()>
-    Public Shared Sub Main(ByVal args As String())
+    Public Shared Function Main(ByVal args As String()) As Integer
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
         SetLanguage(YenMark(GetAppPath) & frmMain.DEFAULT_INI)
+        If args.Length = 8 Then Return RunBatch(args)
         If args.Length > 0 Then BatchInputFile = args(0)
         Application.Run(New frmMain)
-    End Sub
+        Return 0
+    End Function
+
+    ''' <summary>
+    ''' バッチモード: 進行をfrmBatchとコンソールに出し、終了コードを返す
+    ''' </summary>
+    Public Shared Function RunBatch(ByVal args As String()) As Integer
+        bBatch = True
+        Try
+            Win32.AttachConsole(UInteger.MaxValue)
+        Catch ex As Exception
+        End Try
+        Dim log As New frmBatch
+        Dim con As TextWriter = Console.Out
+        Console.SetOut(New BatchWriter(con, log))
+        log.Show()
+        Dim main As New frmMain
+        main.ShowInTaskbar = False
+        main.WindowState = FormWindowState.Minimized
+        main.Show()
+        Dim ret As Integer = main.BatchConvert(args)
+        main.Close()
+        log.Close()
+        Console.SetOut(con)
+        Return ret
+    End Function
+
+    ''' <summary>
+    ''' コンソールとバッチ画面の両方に書く
+    ''' </summary>
+    Private Class BatchWriter
+        Inherits TextWriter
+        Private con As TextWriter
+        Private log As frmBatch
+        Public Sub New(ByVal con As TextWriter, ByVal log As frmBatch)
+            Me.con = con
+            Me.log = log
+        End Sub
+        Public Overrides ReadOnly Property Encoding As System.Text.Encoding
+            Get
+                Return con.Encoding
+            End Get
+        End Property
+        Public Overrides Sub Write(ByVal value As Char)
+            con.Write(value)
+            If value <> ControlChars.Cr And Not log.IsDisposed Then log.msg.AppendText(If(value = ControlChars.Lf, vbCrLf, CStr(value)))
+        End Sub
+    End Class
 
     ''' <summary>
     ''' 言語設定(LANG)を画面の作成前に反映

@@ -861,4 +861,52 @@ Partial Public Class frmMain
     End Function
 #End Region
 
+#Region "バッチ"
+    ''' <summary>
+    ''' バッチ: プロファイルを読み、入力を開き、出力する。0=成功
+    ''' </summary>
+    Public Function BatchConvert(ByVal args() As String) As Integer
+        Dim src As String = args(0), outFile As String = args(1)
+        Dim ini As String = args(6)
+        If ini = "" Or LCase(ini) = "default" Then ini = DEFAULT_INI
+        If LCase(Path.GetExtension(ini)) <> ".ini" Then ini &= ".ini"
+        If Not Path.IsPathRooted(ini) Then ini = YenMark(GetAppPath) & ini
+        GaijiTable.LoadINI(YenMark(GetAppPath) + GAIJI_INI)
+        AccentTable.LoadINI(YenMark(GetAppPath) + ACCENT_INI)
+        If File.Exists(ini) Then LoadINI(ini)
+        TextAozora = New CTextAozora(GaijiTable, AccentTable)
+        If Not (src.StartsWith("http", StringComparison.OrdinalIgnoreCase) Or File.Exists(src) Or Directory.Exists(src)) Then
+            Console.WriteLine(If(EN, "Input not found : ", "入力が見つかりません: ") & src)
+            Return 2
+        End If
+        SetInputFile(src, -1, False, True)
+        If gridDir.RowCount = 0 Then
+            Console.WriteLine(If(EN, "Open Error : ", "開けません: ") & src)
+            Return 3
+        End If
+        If args(2) <> "" Then txtTitle.Text = args(2)
+        If args(3) <> "" Then txtTitleReading.Text = args(3)
+        If args(4) <> "" Then txtAuthor.Text = args(4)
+        If args(5) <> "" Then txtAuthorReading.Text = args(5)
+        Select Case LCase(Path.GetExtension(outFile))
+            Case ".lrf" : radLrf.Checked = True
+            Case ".pdf" : radPDF.Checked = True
+            Case ".lzh", ".cbz"
+                intLhaOrCbz = If(LCase(Path.GetExtension(outFile)) = ".lzh", 0, 1)
+                radLhaOrCbz.Checked = True
+            Case ".epub" : radEpub.Checked = True
+            Case ".mobi" : radMobi.Checked = True
+            Case ".zip" : radZip.Checked = True
+            Case "" : radFile.Checked = True
+            Case Else
+                Console.WriteLine(If(EN, "Unknown output type : ", "出力形式が不明です: ") & outFile)
+                Return 4
+        End Select
+        tabPreview.SelectedIndex = If(LCase(args(7)) = "text", 1, 0)
+        m_OutputFile = outFile
+        btnConv_Click(Nothing, Nothing)
+        Return If(m_LastConvResult, 0, 1)
+    End Function
+#End Region
+
 End Class
