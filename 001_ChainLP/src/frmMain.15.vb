@@ -30,9 +30,8 @@ Partial Public Class frmMain
         Application.DoEvents()
         pnlPreview.Cursor = Cursors.WaitCursor
         pnlPreviewInner.Cursor = Cursors.WaitCursor
-        ' The new table is filled during the scan and bound to the grid after the loop, replacing
-        ' the table that is shown while the scan runs.
-        tbl = MakeGrid()
+        ' The scan marks the rows of the shown table, which is bound again after the loop.
+        tbl = CType(Me.gridDir.DataSource, DataTable)
 
         bDoIsColor = True
 
@@ -105,12 +104,11 @@ Partial Public Class frmMain
                                        Gray = DOC_Level_text.Gray
                                        White = DOC_Level_text.White
 
-                                       BackSide = CBool(dr.Cells("BackSide").Value)
                                        lv = New CLevel(Black, Gray, White)
 
                                    End If
                                    If bIsFigCompulsion = False Then
-                                       outline = CStr(dr.Cells("Outline").Value)
+                                       outline = CStr(dr.Cells("TOC").Value)
 
                                        Dim im As Bitmap
                                        im = ReadImage(CStr(IIf(bHttpTemp, HttpTempFile, pnlDir.Tag)),
