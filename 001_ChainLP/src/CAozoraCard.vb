@@ -1158,7 +1158,8 @@ Public Class CAozoraCard
                     req.Proxy = proxy
                 End If
                 Dim res As System.Net.HttpWebResponse = DirectCast(req.GetResponse(), HttpWebResponse)
-                img = Bitmap.FromStream(res.GetResponseStream())
+                Dim ms As New IO.MemoryStream : res.GetResponseStream().CopyTo(ms) : res.Close()
+                img = Bitmap.FromStream(ms)
                 Return img
             Catch ex As Exception
                 If Me.RetryCount > 0 AndAlso tryCount < RetryCount AndAlso Not ex.Message.ToString.Contains("(407)") Then

@@ -951,7 +951,7 @@ Public Class CComicAnalyze
         ' bRev makes pixels outside [BWLevelDown, BWLevelUp] the hits.
         If bRev Then
             If bIsMultiCore Then
-                Parallel.For(fY, tY - fY + 1, Sub(iy As Integer)
+                Parallel.For(fY, tY + 1, Sub(iy As Integer)
                                                   For lX As Integer = fX To tX
                                                       Dim lpX As Integer = MyStride * iy + lX * MyBitWide + ch
                                                       If (BitImage(lpX) <= BWLevelUp) And (BitImage(lpX) >= BWLevelDown) Then
@@ -982,7 +982,7 @@ Public Class CComicAnalyze
             End If
         Else
             If bIsMultiCore Then
-                Parallel.For(fY, tY - fY + 1, Sub(iy As Integer)
+                Parallel.For(fY, tY + 1, Sub(iy As Integer)
                                                   For lX As Integer = fX To tX
                                                       Dim lpX As Integer = MyStride * iy + lX * MyBitWide + ch
                                                       If (BitImage(lpX) <= BWLevelUp) And (BitImage(lpX) >= BWLevelDown) Then

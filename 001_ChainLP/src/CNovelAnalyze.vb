@@ -170,7 +170,7 @@ Partial Public Class CNovelAnalyze
                     Me.bAngle = True
                     Angle = sngAngle
                     Me.isYokogaki = True
-                    EstSize = GetEstimatedSize(GroupList, 10)
+                    EstSize = GetEstimatedSize(PreGroupList, 10)
                     If EstSize.Width > 0 Then
                         ' The fusion limit scales with character width. Example: a width of 40 and
                         ' a ratio of 1.5 give 60.

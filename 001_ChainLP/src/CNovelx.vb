@@ -161,6 +161,39 @@ Public Class CNovelx
 
 	End Sub
 
+	''' <summary>
+	''' Cuts the page into groups: runs of inked rows, joined over blank gaps of at most meltWidth, make
+	''' bands, and each band is cut the same way by columns. Groups no larger than intDust are dropped. The
+	''' last band (the first for 左右上), when NombreLimitH or lower, holds the page number: its first group
+	''' centred in the middle third (中央下) or in a side third (左右) becomes Nombre.
+	''' </summary>
+	Public Function MakeGroup(ByVal meltWidth As Integer) As ArrayList
+		Dim ret As New ArrayList
+		Dim rows As ArrayList = GetLinearHiLo(VLiner, 1, meltWidth)
+		For i0 As Integer = 0 To rows.Count - 1
+			Dim row As CLoHi = rows(i0)
+			Dim band As New Rectangle(0, row.Lo, Width, row.Hi - row.Lo)
+			Dim bands As New ArrayList
+			For Each col As CLoHi In GetLinearHiLo(LinearH(band, 0), 1, meltWidth)
+				Dim rect As Rectangle = GetMinRect(New Rectangle(col.Lo, band.Top, col.Hi - col.Lo - 1, band.Height - 1))
+				If rect.X >= 0 And (rect.Width >= intDust Or rect.Height >= intDust) Then
+					bands.Add(New CGroup(New Rectangle(rect.X, rect.Y, rect.Width + 1, rect.Height + 1), CGroup.eGroupStatus.Text))
+				End If
+			Next
+			If rows.Count > 1 And band.Height <= NombreLimitH And i0 = If(NombreMode = eNombreMode.左右上, 0, rows.Count - 1) Then
+				For Each group As CGroup In bands
+					Dim cx As Integer = group.Rect.Left + group.Rect.Width \ 2
+					If (cx > Width / 3 And cx < Width * 2 / 3) = (NombreMode = eNombreMode.中央下) Then
+						group.GroupStatus = CGroup.eGroupStatus.Nombre
+						Exit For
+					End If
+				Next
+			End If
+			ret.AddRange(bands)
+		Next
+		Return ret
+	End Function
+
 	Public Sub MakePreTategaki(ByRef rPreGroup As ArrayList, ByVal bPreTateSplit As Boolean)
 		Dim NextPreGroup As New ArrayList
 
@@ -390,6 +423,19 @@ Public Class CNovelx
 		preTate.Angle = Math.Atan(ret(1)) * (180 / Math.PI)
 		preTate.bAngle = True
 		Return preTate.Angle
+	End Function
+
+	''' <summary>
+	''' Centres of the character boxes, in order; Nothing when the column has none.
+	''' </summary>
+	Public Function GetTateCenterPoints(ByRef preTate As CPreTate) As Point()
+		If preTate.PreMojiList.Count = 0 Then Return Nothing
+		Dim ret(preTate.PreMojiList.Count - 1) As Point
+		For i As Integer = 0 To preTate.PreMojiList.Count - 1
+			Dim rect As Rectangle = preTate.PreMojiList(i)
+			ret(i) = New Point(rect.X + rect.Width \ 2, rect.Y + rect.Height \ 2)
+		Next
+		Return ret
 	End Function
 
 	''' <summary>

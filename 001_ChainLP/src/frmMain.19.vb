@@ -154,17 +154,17 @@ Partial Public Class frmMain
 
         '読み込み回転
         Select Case _cmdReadRole_SelectedIndex
-            Case 1 : bmp.RotateFlip(RotateFlipType.Rotate90FlipNone)
-            Case 2 : bmp.RotateFlip(RotateFlipType.Rotate270FlipNone)
-            Case 3 : bmp.RotateFlip(RotateFlipType.Rotate180FlipNone)
-            Case 4 : If bmp.Width > bmp.Height Then bmp.RotateFlip(RotateFlipType.Rotate90FlipNone)
-            Case 5 : If bmp.Width > bmp.Height Then bmp.RotateFlip(RotateFlipType.Rotate270FlipNone)
+            Case 1 : bmp = RotateImage(bmp, RotateFlipType.Rotate90FlipNone)
+            Case 2 : bmp = RotateImage(bmp, RotateFlipType.Rotate270FlipNone)
+            Case 3 : bmp = RotateImage(bmp, RotateFlipType.Rotate180FlipNone)
+            Case 4 : If bmp.Width > bmp.Height Then bmp = RotateImage(bmp, RotateFlipType.Rotate90FlipNone)
+            Case 5 : If bmp.Width > bmp.Height Then bmp = RotateImage(bmp, RotateFlipType.Rotate270FlipNone)
         End Select
         '行ごとの回転
         Select Case rotate
-            Case 90 : bmp.RotateFlip(RotateFlipType.Rotate90FlipNone)
-            Case 180 : bmp.RotateFlip(RotateFlipType.Rotate180FlipNone)
-            Case 270 : bmp.RotateFlip(RotateFlipType.Rotate270FlipNone)
+            Case 90 : bmp = RotateImage(bmp, RotateFlipType.Rotate90FlipNone)
+            Case 180 : bmp = RotateImage(bmp, RotateFlipType.Rotate180FlipNone)
+            Case 270 : bmp = RotateImage(bmp, RotateFlipType.Rotate270FlipNone)
         End Select
         '事前トリミング
         If pretrim IsNot Nothing AndAlso Not pretrim.IsEmpty Then
@@ -280,11 +280,11 @@ Partial Public Class frmMain
             If (src.Width > src.Height) <> (numWidth.Value > numHeight.Value) Then mode = If(bR2L, eRotateFlipType.SplitR2L, eRotateFlipType.SplitL2R)
         End If
         Select Case mode
-            Case eRotateFlipType.Rotate90 : src.RotateFlip(RotateFlipType.Rotate90FlipNone)
-            Case eRotateFlipType.Rotate180 : src.RotateFlip(RotateFlipType.Rotate180FlipNone)
-            Case eRotateFlipType.Rotate270 : src.RotateFlip(RotateFlipType.Rotate270FlipNone)
-            Case eRotateFlipType.FlipX : src.RotateFlip(RotateFlipType.RotateNoneFlipX)
-            Case eRotateFlipType.FlipY : src.RotateFlip(RotateFlipType.RotateNoneFlipY)
+            Case eRotateFlipType.Rotate90 : src = RotateImage(src, RotateFlipType.Rotate90FlipNone)
+            Case eRotateFlipType.Rotate180 : src = RotateImage(src, RotateFlipType.Rotate180FlipNone)
+            Case eRotateFlipType.Rotate270 : src = RotateImage(src, RotateFlipType.Rotate270FlipNone)
+            Case eRotateFlipType.FlipX : src = RotateImage(src, RotateFlipType.RotateNoneFlipX)
+            Case eRotateFlipType.FlipY : src = RotateImage(src, RotateFlipType.RotateNoneFlipY)
         End Select
         Dim bSplit As Boolean = mode >= eRotateFlipType.SplitR2L
         If (mode = eRotateFlipType.SplitR2LCover Or mode = eRotateFlipType.SplitL2RCover) And rowIndex = 0 Then bSplit = False
@@ -314,6 +314,26 @@ Partial Public Class frmMain
 
     Private Shared Function InterpolationOf(ByVal idx As Integer) As Drawing2D.InterpolationMode
         Return CImageConv.GetInterpolationMode(CType(idx, CImageConv.e補間法))
+    End Function
+
+    ''' <summary>
+    ''' 回転・反転した新しい画像 (Graphics で描く)
+    ''' </summary>
+    Private Shared Function RotateImage(ByVal src As Bitmap, ByVal t As RotateFlipType) As Bitmap
+        Dim bSwap As Boolean = (t = RotateFlipType.Rotate90FlipNone Or t = RotateFlipType.Rotate270FlipNone)
+        Dim w As Integer = src.Width, h As Integer = src.Height
+        Dim bmp As New Bitmap(If(bSwap, h, w), If(bSwap, w, h), PixelFormat.Format24bppRgb)
+        Using gr As Graphics = Graphics.FromImage(bmp)
+            Select Case t
+                Case RotateFlipType.Rotate90FlipNone : gr.TranslateTransform(h, 0) : gr.RotateTransform(90)
+                Case RotateFlipType.Rotate180FlipNone : gr.TranslateTransform(w, h) : gr.RotateTransform(180)
+                Case RotateFlipType.Rotate270FlipNone : gr.TranslateTransform(0, w) : gr.RotateTransform(270)
+                Case RotateFlipType.RotateNoneFlipX : gr.TranslateTransform(w, 0) : gr.ScaleTransform(-1, 1)
+                Case RotateFlipType.RotateNoneFlipY : gr.TranslateTransform(0, h) : gr.ScaleTransform(1, -1)
+            End Select
+            gr.DrawImage(src, 0, 0, w, h)
+        End Using
+        Return bmp
     End Function
 
     Private Shared Function CropImage(ByVal src As Bitmap, ByVal rc As Rectangle) As Bitmap

@@ -23,10 +23,8 @@ Partial Public Class frmSetting
     Private objOwner As frmMain
 
     ''' <summary>
-    ''' pdfiTextFontList is Nothing until an array is assigned; a For Each over it or an index into
-    ''' it throws NullReferenceException in that state, so it must be checked first. An empty array,
-    ''' unlike Nothing, just loops zero times.
+    ''' pdfiTextFontList holds the four PDF font names, indexes 0 to 3.
     ''' </summary>
-    Private pdfiTextFontList As String()
+    Private pdfiTextFontList(3) As String
 
 End Class

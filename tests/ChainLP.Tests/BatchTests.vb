@@ -1,0 +1,28 @@
+''' <summary>
+''' バッチ起動 (BatchLP.exe が渡す8引数)
+''' </summary>
+Public Class BatchTests
+    <Fact>
+    Public Sub BatchMakesZipWithPagesInOrder()
+        Dim dir As String = MakeFolder({"p1.png", "p2.png", "p3.png"})
+        Dim outFile As String = Path.Combine(dir, "book.zip")
+        Try
+            Assert.Equal(0, Program.RunBatch({dir, outFile, "題", "", "著者", "", "default", "graphics"}))
+        Finally
+            bBatch = False
+        End Try
+        Dim names = Arc.GetArchiveList(Arc.eArcMode.Zip, IntPtr.Zero, outFile)
+        Assert.Equal({"P00001.jpg", "P00002.jpg", "P00003.jpg"}, CType(names, ArrayList).Cast(Of Arc.INDIVIDUALINFO).Select(Function(i) i.szFileName).ToArray)
+    End Sub
+
+    <Fact>
+    Public Sub BatchFailsOnMissingInputAndUnknownOutput()
+        Dim dir As String = MakeFolder({"p1.png"})
+        Try
+            Assert.Equal(2, Program.RunBatch({dir & "_missing", Path.Combine(dir, "b.zip"), "", "", "", "", "default", "graphics"}))
+            Assert.Equal(4, Program.RunBatch({dir, Path.Combine(dir, "b.xyz"), "", "", "", "", "default", "graphics"}))
+        Finally
+            bBatch = False
+        End Try
+    End Sub
+End Class
