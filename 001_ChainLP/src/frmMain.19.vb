@@ -917,6 +917,12 @@ Partial Public Class frmMain
             Case ".epub" : radEpub.Checked = True
             Case ".mobi" : radMobi.Checked = True
             Case ".zip" : radZip.Checked = True
+            Case ".7z"
+                For Each rad As RadioButton In {radFile, radLhaOrCbz, radZip, radLrf, radPDF, radEpub, radMobi}
+                    rad.Checked = False
+                Next
+                OutputMode = eOutputMode.File
+                OutputArcMode = Arc.eArcMode.SevenZip
             Case "" : radFile.Checked = True
             Case Else
                 Console.WriteLine(If(EN, "Unknown output type : ", "出力形式が不明です: ") & outFile)

@@ -69,4 +69,37 @@ Public Class MainWindowTests
             Assert.Equal(2, frm.PreviewList.Count)
         End Using
     End Sub
+    <Fact>
+    Public Sub TwoInOneJoinsPagesAndWidthLockKeepsAspect()
+        Dim dir As String = MakeFolder({"1.png", "2.png", "3.png"}, 300, 400)
+        Using frm As frmMain = OpenMain(dir)
+            frm.numWidth.Value = 600 : frm.numHeight.Value = 800
+            frm.cmb2in1.SelectedIndex = frmMain.e2in1.R2L
+            frm.OutputImages = 10
+            Assert.True(frm.Image2DocFile(dir, frm.gridDir, ""))
+            Assert.Equal(2, frm.PreviewList.Count)
+            frm.cmb2in1.SelectedIndex = 0
+            frm.chkAnaPrio.Checked = False
+            frm.cmbWHLockMode.SelectedIndex = frmMain.eModeWH.W
+            frm.SetRowSelection()
+            Assert.Equal(New Size(600, 800), frm.m_Preview.Size)
+            frm.numHeight.Value = 1000
+            frm.SetRowSelection()
+            Assert.Equal(New Size(600, 800), frm.m_Preview.Size)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SettingsSaveAndLoadBack()
+        Dim ini As String = Path.GetTempFileName
+        Using frm As New frmMain
+            frm.numWidth.Value = 758 : frm.intDOC_Quality_text = 55
+            frm.SaveIni(ini)
+        End Using
+        Using frm As New frmMain
+            frm.LoadINI(ini)
+            Assert.Equal(758D, frm.numWidth.Value)
+            Assert.Equal(55, frm.intDOC_Quality_text)
+        End Using
+    End Sub
 End Class
