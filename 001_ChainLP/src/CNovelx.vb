@@ -138,7 +138,7 @@ Public Class CNovelx
 
 		Angle = Me.GetCenterAngle(PreGroupList)
 
-		Return Nothing
+		Return Me.bAngle
 
 	End Function
 

@@ -26,6 +26,8 @@ Partial Public Class frmMain
         _cmbRuler_SelectedIndex = Math.Max(cmbRuler.SelectedIndex, 0)
         _WHLockMode = Math.Max(cmbWHLockMode.SelectedIndex, 0)
         _chkMedian_Checked = chkMedian.Checked
+        Test1ToolStripMenuItem.Visible = Test_bNewNovelAnalyze
+        Test2ToolStripMenuItem.Visible = Test_bNewNovelAnalyze
 
         If radLrf.Checked Then
             OutputMode = eOutputMode.LRF
@@ -879,6 +881,50 @@ Partial Public Class frmMain
         End If
         Return True
     End Function
+#End Region
+
+#Region "試験的な解析"
+    ''' <summary>
+    ''' 新しい小説解析(CNovelx)を表示中のページに試す: 角度と文字グループを表示
+    ''' </summary>
+    Private Sub Test1ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Test1ToolStripMenuItem.Click
+        If bBusy Or m_PrePreview Is Nothing Then Exit Sub
+        Dim nx As New CNovelx
+        nx.BWLevel = intBWLevel
+        nx.intDust = intDust
+        nx.NombreMode = _cmdNombre_SelectedIndex
+        If Not nx.Load(m_PrePreview, False, bIsMultiCore) Then Exit Sub
+        nx.PreAnalyze()
+        Dim rects As New List(Of Rectangle)
+        For Each grp As CGroup In nx.PreGroupList
+            rects.Add(grp.Rect)
+        Next
+        ShowTestResult(nx.Angle, rects)
+    End Sub
+
+    ''' <summary>
+    ''' コミック解析を表示中のページに試す: 角度と絵の範囲を表示
+    ''' </summary>
+    Private Sub Test2ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Test2ToolStripMenuItem.Click
+        If bBusy Or m_PrePreview Is Nothing Then Exit Sub
+        Dim ca As New CComicAnalyze
+        Dim src As Bitmap = m_PrePreview.Clone(New Rectangle(0, 0, m_PrePreview.Width, m_PrePreview.Height), PixelFormat.Format24bppRgb)
+        If Not ca.Analyze(src) Then Exit Sub
+        ShowTestResult(ca.Angle, New List(Of Rectangle) From {ca.GetPictureRectangle(src)})
+    End Sub
+
+    Private Sub ShowTestResult(ByVal angle As Double, ByVal rects As List(Of Rectangle))
+        Dim bmp As Bitmap = m_PrePreview.Clone(New Rectangle(0, 0, m_PrePreview.Width, m_PrePreview.Height), PixelFormat.Format24bppRgb)
+        Using gr As Graphics = Graphics.FromImage(bmp), pen As New Pen(Color.Red, 2)
+            For Each rc As Rectangle In rects
+                gr.DrawRectangle(pen, rc)
+            Next
+        End Using
+        m_Preview = bmp
+        m_PreviewContent = Rectangle.Empty
+        labMessage.Text = If(EN, "Angle ", "角度 ") & angle.ToString("0.00") & " / " & rects.Count
+        pnlPreviewInner.Invalidate()
+    End Sub
 #End Region
 
 #Region "バッチ"
