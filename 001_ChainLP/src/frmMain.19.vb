@@ -854,6 +854,7 @@ Partial Public Class frmMain
             name = Path.GetFileNameWithoutExtension(srcName) & If(part > 0, "_" & part, "")
         End If
         name &= CImageConv.GetMimeExt(mime)
+        If doc.FileInfo.OutputMode = CImage2Doc.eOutputMode.File Then name = YenMark(doc.FileInfo.BaseFilename) & name
         Dim quality As Integer = If(bPict, intDOC_Quality_Pict, intDOC_Quality_text)
         Dim depth As Integer = If(bPict, intDOC_Depth_Pict, intDOC_Depth_text)
         Dim dither As Integer = If(bPict, intDOC_Dither_Pict, intDOC_Dither_text)

@@ -25,4 +25,15 @@ Public Class BatchTests
             bBatch = False
         End Try
     End Sub
+    <Fact>
+    Public Sub BatchWritesImageFolder()
+        Dim dir As String = MakeFolder({"p1.png", "p2.png"})
+        Dim outDir As String = Path.Combine(dir, "book")
+        Try
+            Assert.Equal(0, Program.RunBatch({dir, outDir, "題", "", "", "", "default", "graphics"}))
+        Finally
+            bBatch = False
+        End Try
+        Assert.Equal({"P00001.jpg", "P00002.jpg"}, Directory.GetFiles(outDir).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray)
+    End Sub
 End Class
