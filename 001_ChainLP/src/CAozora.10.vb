@@ -51,7 +51,7 @@ Partial Public Class CAozora
             Dim grTemp As Graphics = Graphics.FromImage(bmpTemp)
             grTemp.Clear(Color.White)
             If bTategaki Then
-                grTemp.DrawString(s, Parent.TextFont(size).Font, Brushes.Black, 0, 0, drawTate)
+                TateDrawString(grTemp, s, Parent.TextFont(size).Font, Brushes.Black, 0, 0, drawTate)
             Else
                 grTemp.DrawString(s, Parent.TextFont(size).Font, Brushes.Black, 0, 0)
             End If
@@ -345,10 +345,11 @@ Partial Public Class CAozora
             doc.AddCreator(docInfo.Creator)
 
             '２０１４．２．３マニュアルの右起こし・左起こしを入れる
+            '右綴じと左綴じが逆だった(修正)
             If fileInfo.DirectionR2L Then
-                writer.ViewerPreferences = PdfWriter.DisplayDocTitle
-            Else
                 writer.ViewerPreferences = PdfWriter.DirectionR2L
+            Else
+                writer.ViewerPreferences = PdfWriter.DisplayDocTitle
             End If
 
             AoFontfile(0) = AoTextname2file(objOwner.PdfiText_TextFont)

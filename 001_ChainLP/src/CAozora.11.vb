@@ -231,6 +231,34 @@ Partial Public Class CAozora
             End Sub
 
             ''' <summary>
+            ''' 縦書きの描画。Mono(libgdiplus)の DirectionVertical は文字列ごと90°回すだけで全角文字まで
+            ''' 横倒しになる(縦書きが描けない不具合の修正)。Monoでは PDF出力と同じ規則で1文字ずつ描く
+            ''' </summary>
+            Friend Shared Sub TateDrawString(ByVal g As Graphics, ByVal s As String, ByVal fnt As Font, ByVal br As Brush, ByVal x As Single, ByVal y As Single, ByVal sf As StringFormat)
+                If Type.GetType("Mono.Runtime") Is Nothing Then
+                    g.DrawString(s, fnt, br, x, y, sf)
+                    Return
+                End If
+                Dim m As Single = fnt.SizeInPoints * g.DpiY / 72
+                For Each c As String In s
+                    Dim bRT As Boolean = CAozora.IsAokinRT(c), bK As Boolean = CAozora.IsAokinR(c)
+                    If CAozora.IsAokinRole(c) OrElse ((Not CAozora.IsZenkaku(c) OrElse CAozora.IsTatemoji(c)) And Not (bRT Or bK)) Then
+                        '半角・括弧・長音などは右へ90°回す
+                        Dim mat As Drawing2D.Matrix = g.Transform
+                        g.TranslateTransform(x + fnt.GetHeight(g), y)
+                        g.RotateTransform(90)
+                        g.DrawString(c, fnt, br, 0, 0)
+                        g.Transform = mat
+                        y += g.MeasureString(c, fnt, PointF.Empty, StringFormat.GenericTypographic).Width
+                    Else
+                        '句読点は右上、小書きは少し右上へ
+                        g.DrawString(c, fnt, br, x + If(bRT, m * 0.6F, If(bK, m / 6, 0)), y - If(bRT, m * 0.6F, If(bK, m * 0.1F, 0)))
+                        y += m
+                    End If
+                Next
+            End Sub
+
+            ''' <summary>
             ''' 文字列を表示する
             ''' </summary>
             ''' <param name="g">Nothing以外が指定された場合そちらを優先し描画をおこなう</param>
@@ -251,7 +279,7 @@ Partial Public Class CAozora
 
                 If g IsNot Nothing Then
                     If drawTate IsNot Nothing Then
-                        g.DrawString(s, fnt, br, x, y, drawTate)
+                        TateDrawString(g, s, fnt, br, x, y, drawTate)
                     Else
                         g.DrawString(s, fnt, br, x, y)
                     End If
@@ -401,7 +429,7 @@ Partial Public Class CAozora
                     ' first. With y = 190 the text still starts at 190 on screen, only taller.
                     l_mat2.Scale(1, sz, Drawing2D.MatrixOrder.Prepend)
                     g.Transform = l_mat2
-                    g.DrawString(s, fnt, br, x, y / sz, drawTate)
+                    TateDrawString(g, s, fnt, br, x, y / sz, drawTate)
                     g.Transform = l_mat
                     l_mat2.Dispose()
                     Return

@@ -347,7 +347,7 @@ Partial Public Class CAozora
                         If bTategaki = True Then
                             AoDrawString(g, driveMoji.s, SubFont, brush_fore, driveMoji.cur.X, driveMoji.cur.Y + cHeight * (1 - Parent.Text_BuretteHoseiF) * 0.5, False, sf, 0, 0)
                         Else
-                            AoDrawString(g, driveMoji.s, SubFont, brush_fore, driveMoji.cur.X + cWidth * (1 - Parent.Text_BuretteHoseiF) * 0.5, driveMoji.cur.Y * (1 - Parent.Text_BuretteHoseiF), False, Nothing, 0, 0)
+                            AoDrawString(g, driveMoji.s, SubFont, brush_fore, driveMoji.cur.X + cWidth * (1 - Parent.Text_BuretteHoseiF) * 0.5, driveMoji.cur.Y + cHeight * (1 - Parent.Text_BuretteHoseiF), False, Nothing, 0, 0) '横書きの返り点がY座標の掛け算でページ上端に出ていた(修正)
                         End If
                     ElseIf driveMoji.bNinoji = True AndAlso Parent.Text_OdorijiImage = True AndAlso My.Resources.ni Is Nothing = False Then
                         ' The image is fitted into the cell by the smaller scale ratio and centred
@@ -565,7 +565,7 @@ Partial Public Class CAozora
                             For ix As Integer = 0 To driveMoji.s.Length - 1
                                 Dim str As String = driveMoji.s(ix)
                                 If bTategaki = True Then
-                                    g.DrawString(str, tmpFont, brush_fore, dx, driveMoji.cur.Y, sf)
+                                    TateDrawString(g, str, tmpFont, brush_fore, dx, driveMoji.cur.Y, sf)
                                 Else
                                     g.DrawString(str, tmpFont, brush_fore, dx, driveMoji.cur.Y)
                                 End If
@@ -595,7 +595,7 @@ Partial Public Class CAozora
                             For ix As Integer = 0 To driveMoji.s.Length - 1
                                 Dim str As String = driveMoji.s(ix)
                                 If bTategaki = True Then
-                                    g.DrawString(str, tmpFont, brush_fore, driveMoji.cur.X, dy, sf)
+                                    TateDrawString(g, str, tmpFont, brush_fore, driveMoji.cur.X, dy, sf)
                                 Else
                                     g.DrawString(str, tmpFont, brush_fore, driveMoji.cur.X, dy)
                                 End If
@@ -615,7 +615,7 @@ Partial Public Class CAozora
                         ' at half size.
                         If g Is Nothing = False Then
                             If bTategaki = True Then
-                                g.DrawString("囗", tmpFont, brush_fore, driveMoji.cur.X, driveMoji.cur.Y, sf)
+                                TateDrawString(g, "囗", tmpFont, brush_fore, driveMoji.cur.X, driveMoji.cur.Y, sf)
                             Else
                                 g.DrawString("囗", tmpFont, brush_fore, driveMoji.cur.X, driveMoji.cur.Y)
                             End If
@@ -631,7 +631,7 @@ Partial Public Class CAozora
                             Dim dx As Single = (driveMoji.cur.X + cHeight * 0.25) / kRatio
                             Dim dy As Single = (driveMoji.cur.Y + cWidth * 0.25) / kRatio
                             If bTategaki = True Then
-                                g.DrawString(driveMoji.s, tmpFont, brush_fore, dx, dy, sf)
+                                TateDrawString(g, driveMoji.s, tmpFont, brush_fore, dx, dy, sf)
                             Else
                                 g.DrawString(driveMoji.s, tmpFont, brush_fore, dx, dy)
                             End If
@@ -910,10 +910,10 @@ Partial Public Class CAozora
 
                     End If
                 Next
-                ' The last group is drawn only for vertical pages, and only it is inflated by a
+                ' Only the last group is inflated by a
                 ' quarter cell on each side. Frames drawn inside the loop are not inflated.
+                '横書きでは最後の囲みが描かれなかった(修正)
                 If pt0.IsEmpty = False Then
-                    If bTategaki = True Then
                         Dim rect As Rectangle = Rectangle.FromLTRB( _
                                                  Math.Min(pt0.X, pt1.X), _
                                                  Math.Min(pt0.Y, pt1.Y), _
@@ -921,8 +921,6 @@ Partial Public Class CAozora
                                                  Math.Max(pt0.Y, pt1.Y))
                         rect.Inflate(Parent.TextFont(0).Width / 4, Parent.TextFont(0).Height / 4)
                         AoDrawRectangle(g, foreColor, rect)
-                    End If
-
                 End If
             Next k
 

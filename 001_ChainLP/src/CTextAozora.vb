@@ -201,8 +201,8 @@ Public Class CTextAozora
                 Dim ArcFile As String = alist(0).ArcFile
                 Dim ArcLen As UInteger = alist(0).ArcLen
                 alist.Clear()
-                Return ReadText(rOwner, Nothing, frmMain.eFileMode.Zip, _
-                                            file, ArcFile, ArcLen, rProgressBar, False, log)
+                Return ReadText(rOwner, Nothing, Me.FileMode, _
+                                            file, ArcFile, ArcLen, rProgressBar, False, log) 'Zip固定だった(LHA/RARが読めない不具合の修正)
 
             Case frmMain.eFileMode.Text
                 Me.ErrMsg = "対応していないデータ形式です。"
@@ -267,6 +267,7 @@ Public Class CTextAozora
         Me.FileMode = frmMain.eFileMode.XML
         Lines.Clear()
 
+        If rProgressBar Is Nothing Then rProgressBar = New ToolStripProgressBar 'Nothing(バッチ等)で落ちていた(修正)
         rProgressBar.Value = 0
         rProgressBar.Maximum = RssList.Count
         rProgressBar.Visible = True
@@ -1278,7 +1279,7 @@ LABEXIT:
                             ' double-byte chars give such values under a double-byte system code
                             ' page. Other non-empty lines are only remembered as the latest
                             ' TitleBk.
-                            If Microsoft.VisualBasic.Asc(Microsoft.VisualBasic.Left(line, 1)) < 0 Then
+                            If CAozora.IsZenkaku(Microsoft.VisualBasic.Left(line, 1)) Then 'Asc<0 はMonoで真にならない(修正)
                                 lst.Add(line)
                             Else
                                 TitleBk = line
@@ -1759,6 +1760,8 @@ LABEXIT:
         End If
 
         Console.WriteLine("出力を行います。")
+        'タイトル・著者がXMLエスケープされていなかった(修正)
+        title = Security.SecurityElement.Escape(title) : author = Security.SecurityElement.Escape(author)
 
         Dim guid As String = System.Guid.NewGuid.ToString
 
@@ -1847,7 +1850,7 @@ LABEXIT:
         Catch ex As Exception
             Return ""
         End Try
-        sw.WriteLine("application/epub+zip")
+        sw.Write("application/epub+zip") '改行が付いていた(修正)
         sw.Close()
         sw.Dispose()
         Return Pfile
@@ -1975,7 +1978,7 @@ LABEXIT:
         sw.WriteLine("<meta name=""dtb:totalPageCount"" content=""0""/>")
         sw.WriteLine("<meta name=""dtb:maxPageNumber"" content=""0""/>")
         sw.WriteLine("</head>")
-        sw.WriteLine("<docTitle><text>" & Me.Title & "</text></docTitle>")
+        sw.WriteLine("<docTitle><text>" & Security.SecurityElement.Escape(Me.Title) & "</text></docTitle>")
         sw.WriteLine("<navMap>")
         Dim iCnt As Integer = 1
         ' Here tMidashi holds the path and fmt the heading. Entries without a heading use the
@@ -2040,7 +2043,7 @@ LABEXIT:
             End If
 
             If System.IO.Path.GetExtension(tMidashi) = ".xhtml" Then
-                sw.WriteLine("<p><a href=""content/" & System.IO.Path.GetFileName(tMidashi) & """>" & fmt & "</a></p>")
+                sw.WriteLine("<p><a href=""" & System.IO.Path.GetFileName(tMidashi) & """>" & fmt & "</a></p>") 'content/content/ を指していた(修正)
                 iCnt += 1
             End If
         Next
@@ -2120,7 +2123,7 @@ LABEXIT:
         sw.WriteLine("  margin-top: " & marTop & ";")
         sw.WriteLine("  margin-bottom: " & marBottom & ";")
         sw.WriteLine("  margin-left: 0em;")
-        sw.WriteLine("  margin-right: " & marRight & "em;")
+        sw.WriteLine("  margin-right: " & marRight & ";") '既定値"0em"に"em"を足して"0emem"になっていた(修正)
         sw.WriteLine("}")
 
         sw.WriteLine("p.center {")
@@ -2297,7 +2300,7 @@ LABEXIT:
                     End If
 
                     If bmp Is Nothing Then
-                        sw.WriteLine("<p>" & picFile & "</P>")
+                        sw.WriteLine("<p>" & picFile & "</p>") '</P>はXHTMLで不正(修正)
                         If log IsNot Nothing Then log.WriteLine(vbTab & "挿絵不明=" & picFile)
                         Console.WriteLine("　挿絵不明=" & picFile)
                     Else
@@ -2824,6 +2827,7 @@ LABEXIT:
             If bpos < 0 Then Exit Sub
 
             Dim oLine As cALine = Nothing
+            Dim iMin As Integer = 0 '前のルビの親文字まで遡り、東《ひがし》京《きょう》で前のルビが消えていた(修正)
             ' Scans children up to this one. A "｜" marks a base start, and a "《" seen after it
             ' means that bar was already used by an earlier ruby, so the bar is dropped.
             For Each aline As cALine In Me.Parent.Children
@@ -2836,6 +2840,7 @@ LABEXIT:
                             Exit For
                         Else
                             oLine = Nothing
+                            iMin = aline.Pos
                         End If
                     End If
                 End If
@@ -2846,7 +2851,7 @@ LABEXIT:
                 Dim mode As cAChar.eCharMode = DirectCast(Me.Parent.AChars(iStart), cAChar).IsCharMode
                 ' Chars of mode None ("ー", "～", Ku or ni chars) do not end the run. For
                 ' "あいう漢字《かんじ》" the run stops at "う", so iStart is 3 and the base is "漢字".
-                While iStart <> 0
+                While iStart > iMin
                     Dim newmode As cAChar.eCharMode = DirectCast(Me.Parent.AChars(iStart - 1), cAChar).IsCharMode
                     If newmode <> cAChar.eCharMode.None And mode <> newmode Then Exit While
                     iStart -= 1
@@ -3487,8 +3492,7 @@ LABEXIT:
                         ret.Append("<ruby>")
                         ret.Append("<rb>")
                         ' Copies the base chars and moves i past them, so the outer loop does not
-                        ' write them again. ach ends on the char after the base, which the append
-                        ' below writes.
+                        ' write them again.
                         For j As Integer = 1 To ach.BaseCount
                             ret.Append(ach.s)
                             i += 1
@@ -3544,6 +3548,8 @@ LABEXIT:
                             End If
                         End If
                     End If
+                    'ルビの後の1文字を素で書き、行末の親文字を二度書き・続くルビを落としていた(修正)。次の文字は次の周回で
+                    i -= 1 : Continue For
                 End If
                 ret.Append(ach.s)
                 If ach.Gaiji <> "" Then
@@ -3580,7 +3586,8 @@ LABEXIT:
             If bItalic Then ret.Append("</span>")
             If bBold Then ret.Append("</span>")
 
-            If bCrlf Then ret.AppendLine("")
+            'Monoの AppendLine は LF だけで、CRLF を2文字削る側(CreateIndexXhtmlFile)が本文末尾を欠いた(修正)
+            If bCrlf Then ret.Append(vbCrLf)
         End Sub
     End Class
 

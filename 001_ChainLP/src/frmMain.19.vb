@@ -703,7 +703,10 @@ Partial Public Class frmMain
         ElseIf bRet Then
             Dim wav As String = YenMark(GetAppPath) & "complete.wav"
             If File.Exists(wav) Then My.Computer.Audio.Play(wav)
-            If bAozoraOpen And File.Exists(m_OutputFile) And bIsAozoraText Then Process.Start(m_OutputFile)
+            Try
+                If bAozoraOpen And File.Exists(m_OutputFile) And bIsAozoraText Then Process.Start(m_OutputFile)
+            Catch ex As Exception
+            End Try
         End If
         m_LastConvResult = bRet
     End Sub

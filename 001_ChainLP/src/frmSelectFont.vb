@@ -152,7 +152,8 @@ Public Class frmSelectFont
 
                     ' A .ttf that loads but whose first family name fails IsZenkaku is not listed
                     ' at all.
-                    If CAozora.IsZenkaku(fname) Then
+                    'Mono(libgdiplus)はファミリー名を英語名で返すので、日本語名に限ると一つも載らない(修正)
+                    If CAozora.IsZenkaku(fname) Or Type.GetType("Mono.Runtime") IsNot Nothing Then
                         fname &= " [" & IO.Path.GetFileName(fc) & "]"
 
                         cmbAoText.Items.Add(fname)
@@ -178,7 +179,7 @@ Public Class frmSelectFont
 
                     Dim IsExist As Boolean = False
                     For Each ffm As Drawing.FontFamily In pfc.Families
-                        If CAozora.IsZenkaku(ffm.Name) Then
+                        If CAozora.IsZenkaku(ffm.Name) Or Type.GetType("Mono.Runtime") IsNot Nothing Then
                             IsExist = True
                             Exit For
                         End If
