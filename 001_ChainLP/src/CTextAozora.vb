@@ -342,7 +342,7 @@ Public Class CTextAozora
                         strHtmlActiveStart = strHtmlActiveStart.Replace("%t", rss.Title)
                         strHtmlActiveEnd = strHtmlActiveEnd.Replace("%t", rss.Title)
 
-                        Dim ALineList As ArrayList = ReadHtml(rOwner, t, rss.Link, rProgressBar, txtBox)
+                        Dim ALineList As ArrayList = ReadHtml(rOwner, t, rss.Link, Nothing, txtBox)
                         ' ReadHtml always returns its first empty line, so a count of one means no
                         ' text was found.
                         If ALineList.Count > 1 Then

@@ -448,7 +448,7 @@ DLListStope:
                 Try
                     ' Completion sound. A missing or unplayable complete.wav is ignored.
                     Dim sp As New System.Media.SoundPlayer(g.YenMark(g.GetAppPath()) & "complete.wav")
-                    sp.Play()
+                    If IO.File.Exists(sp.SoundLocation) Then sp.Play()
                 Catch ex As Exception
                 End Try
 
@@ -477,9 +477,9 @@ DLListStope:
                     Else
                         TextAozora.ViewAozora(txtAozora, TextAozora_PreviewLine)
                     End If
+                    bIsAozoraText = True
                     Call SetDocInfo()
 
-                    bIsAozoraText = True
                     MakeAozoraList()
                     pnlDir.Tag = FirstURL
                     pnlDir.Invalidate()

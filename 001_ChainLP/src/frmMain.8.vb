@@ -13,7 +13,7 @@ Partial Public Class frmMain
         ToolStripProgressBar1.Value = 0
 
         '現在のディレクトリの階層がnetならボタン類を非表示に
-        mnuFileNextUrl.Enabled = pnlDir.Tag.contains("http:")
+        mnuFileNextUrl.Enabled = (pnlDir.Tag & "").Contains("http:")
         ' The button mirrors the menu state and must be set after it.
         btnFileNextUrl.Visible = mnuFileNextUrl.Enabled
 
