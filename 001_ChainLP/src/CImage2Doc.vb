@@ -56,6 +56,7 @@ Public Class CImage2Doc
     Protected Shared mutex_SetCompressFolder As New System.Threading.Mutex(False, "SetCompressFolder")
 
     Public PdfImageFiles As New ArrayList ' filename & vbTab & w & vbTab & h & vbTab & Mime & vbTab & Depth
+    Private vPdfOutlines As New Dictionary(Of String, String) ' vPDFのページファイル → しおり
     ''' <summary>
     ''' Fills in defaults: bind "_" when empty, 5 number columns when not positive. Plain file
     ''' output never splits.
@@ -245,6 +246,7 @@ Public Class CImage2Doc
                     ' only in EndDoc.
                     ArchiveFile = YenMark(IO.Path.GetTempPath()) & IO.Path.GetRandomFileName()
                     TempArcFilenames.Add(ArchiveFile)
+                    TempImageFolders.Add("") 'no folder, but EndDoc reads one per volume
                 Else
                     ArchiveFile = TempArcFilenames(lFindex)
                 End If
@@ -284,6 +286,7 @@ Public Class CImage2Doc
                     ImageFolder = TempImageFolders(lFindex)
                 End If
                 Dim newfilename As String = YenMark(ImageFolder) & IO.Path.GetFileName(filename)
+                If bOutline And strOutlineName <> "" Then vPdfOutlines(IO.Path.GetFileName(filename)) = strOutlineName
                 Try
                     Dim newFS As New System.IO.FileStream(newfilename, IO.FileMode.Create, IO.FileAccess.Write)
                     ' vPDF stores every page as a one-page PDF: JPEG input uses PDFj, EXTERNAL
@@ -376,8 +379,9 @@ Public Class CImage2Doc
         Return True
     End Function
     Public Sub EndCancel()
-        ' ePub and Mobi never raise intDocCount, so it is set to 1 to make the loop run once.
-        If (FileInfo.OutputMode = eOutputMode.ePub Or FileInfo.OutputMode = eOutputMode.Mobi) And intDocCount = 0 Then
+        ' Only PDF and LRF always count their volumes; for the other modes (archives without
+        ' splitting, ePub, Mobi) it is set to 1 to make the loop run once.
+        If FileInfo.OutputMode <> eOutputMode.PDF And FileInfo.OutputMode <> eOutputMode.LRF And intDocCount = 0 Then
             intDocCount = 1
         End If
 
@@ -434,6 +438,7 @@ Public Class CImage2Doc
                 Case eOutputMode.LRF
                     CType(objDoc(i), CLRF).EndLRF(sstable)
                 Case eOutputMode.Lha, eOutputMode.Zip, eOutputMode.SevenZip, eOutputMode.vPDF
+                    If i > 0 Then Exit Select 'the first pass finishes every volume
                     If FileInfo.bZipLaterComp Or FileInfo.OutputMode = eOutputMode.vPDF Then
                         For j As Integer = 0 To TempArcFilenames.Count - 1
                             Dim ImageFolder As String = TempImageFolders(j)
@@ -450,10 +455,11 @@ Public Class CImage2Doc
                                     Dim cb As PdfCopy = Nothing
 
                                     Try
-                                        ' Pages are merged in the order Directory.GetFiles returns
-                                        ' the one-page PDFs. An empty folder creates no document,
+                                        ' Pages are merged in file name order (GetFiles has no set
+                                        ' order outside NTFS). An empty folder creates no document,
                                         ' still counts as success, and produces no file.
                                         Dim apath As String() = System.IO.Directory.GetFiles(newfilename)
+                                        Array.Sort(apath, StringComparer.OrdinalIgnoreCase)
                                         For i2 As Integer = 0 To apath.Length - 1
                                             Dim fromfilename As String = apath(i2)
                                             Dim reader As PdfReader = New PdfReader(fromfilename)
@@ -483,6 +489,9 @@ Public Class CImage2Doc
                                                 Dim page As PdfImportedPage = cb.GetImportedPage(reader, j2)
                                                 cb.AddPage(page)
                                             Next
+                                            If vPdfOutlines.ContainsKey(IO.Path.GetFileName(fromfilename)) Then
+                                                Dim outline As New PdfOutline(cb.RootOutline, PdfAction.GotoLocalPage(cb.CurrentPageNumber - reader.NumberOfPages, New PdfDestination(PdfDestination.FIT), cb), vPdfOutlines(IO.Path.GetFileName(fromfilename)))
+                                            End If
 
                                             Dim form As PRAcroForm = reader.AcroForm
                                             ' Copies the form fields of a page file when it has
@@ -651,7 +660,7 @@ Public Class CImage2Doc
         Catch ex As Exception
             Return ""
         End Try
-        objStream.WriteLine("application/epub+zip")
+        objStream.Write("application/epub+zip")
         objStream.Close() : objStream.Dispose()
 
         Return filename
@@ -760,7 +769,7 @@ Public Class CImage2Doc
             Return ""
         End Try
         objStream.WriteLine("<?xml version=""1.0""  encoding=""UTF-8""?>")
-        objStream.WriteLine("<package xmlns=""http://www.idpf.org/2007/opf"" version=""2.0"" unique-identifier=""calibre_id"">")
+        objStream.WriteLine("<package xmlns=""http://www.idpf.org/2007/opf"" version=""2.0"" unique-identifier=""ChainLP_id"">")
         objStream.WriteLine("<metadata xmlns:dc=""http://purl.org/dc/elements/1.1/"" xmlns:opf=""http://www.idpf.org/2007/opf"" xmlns:Txt2ePub=""http://ebook-tools.example/blog/metadata"">")
         objStream.WriteLine("<dc:title>" & title & "</dc:title>")
         objStream.WriteLine("<dc:creator opf:role=""aut"" opf:file-as=""" & auther & """>" & auther & "</dc:creator>")
@@ -838,9 +847,9 @@ Public Class CImage2Doc
         objStream.WriteLine("</manifest>")
 
         If FileInfo.DirectionR2L Then
-            objStream.WriteLine("<spine page-progression-direction=""rtl"">")
+            objStream.WriteLine("<spine toc=""ncx"" page-progression-direction=""rtl"">")
         Else
-            objStream.WriteLine("<spine>")
+            objStream.WriteLine("<spine toc=""ncx"">")
         End If
         idx = 0
         If FileInfo.bePubReverse Then

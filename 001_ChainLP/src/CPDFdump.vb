@@ -931,8 +931,8 @@ Public Class CPDFdump
                     strWrk &= Chr(chWrk)
                 Case Else
                     If bReturnLF AndAlso (strWrk <> "" And bLF Or strWrk <> "" And bCR) Then
-                        pdf_pos = -1
-                        pos = -1
+                        pdf_pos -= 1
+                        pos -= 1
                         Exit While
                     Else
                         strWrk &= Chr(chWrk)
@@ -1125,9 +1125,9 @@ Public Class CPDFdump
                     For x As Integer = 0 To width - 1
                         Dim src_pos As Integer = y * (width * 3) + (x * 3)
                         Dim dst_pos As Integer = y * dst_stride + x * 3
-                        buff(dst_pos) = imgBuff(src_pos)
+                        buff(dst_pos) = imgBuff(src_pos + 2)
                         buff(dst_pos + 1) = imgBuff(src_pos + 1)
-                        buff(dst_pos + 2) = imgBuff(src_pos + 2)
+                        buff(dst_pos + 2) = imgBuff(src_pos)
                     Next
                 Next
             Case Else
@@ -1164,6 +1164,10 @@ Public Class CPDFdump
                         If dots >= 8 Then
                             dots = 0
                             p_byte += 1
+                        End If
+                        If (p_dst - 1) Mod dst_stride = line - 1 Then '行末: 出力は Stride まで、元の行はバイト境界まで進める
+                            p_dst += dst_stride - line
+                            If dots > 0 Then dots = 0 : p_byte += 1
                         End If
                     End If
                 End While

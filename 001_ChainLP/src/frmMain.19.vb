@@ -140,6 +140,12 @@ Partial Public Class frmMain
                 SetAoGammaSharp(bFig)
                 src = page.GetPageImage(hWnd, openPath, If(backSide, m_BackPrint, m_TopPrint), colForeColor, colBackColor, _
                                         intTextAntiAliasHint, bGaijiMemo, bZipKakko, pageNo, outline, bOutline)
+            ElseIf FileMode = eFileMode.PDF Then
+                If fileName.StartsWith("I") Then
+                    src = CPDFdump_iTextSharp.GetImage(openPath, fileName, size, PdfRotate, PdfFaxlevel, colBackColor)
+                Else
+                    src = CPDFdump.GetImage(openPath, fileName, size, PdfRotate, PdfFaxlevel, colBackColor)
+                End If
             ElseIf FileMode = eFileMode.Dir Then
                 Dim file As String = YenMark(openPath) & If(dirPath = "", "", YenMark(dirPath)) & fileName
                 src = New Bitmap(New MemoryStream(System.IO.File.ReadAllBytes(file)))

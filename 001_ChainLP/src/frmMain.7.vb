@@ -955,8 +955,10 @@ EndLoad:
                     ' iTextSharp.dll is missing, so that the notice can appear again.
                     Dim tmp As Long = Win32.SHMessageBoxCheck(Me.Handle, msg, "ChainLP", &H40, 0, Application.ProductName & "_PDF")
                 Catch ex As Exception
-                    MessageBox.Show(ex.Message)
+                    MsgBox(msg, MsgBoxStyle.Information)
                 End Try
+            ElseIf g.bBatch Then
+                Console.WriteLine(msg)
             Else
                 MsgBox(msg, MsgBoxStyle.Information)
             End If

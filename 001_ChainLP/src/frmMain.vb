@@ -80,7 +80,7 @@ Partial Public Class frmMain
     ''' This is a bare file name with no folder part. If it is opened as it stands, it resolves
     ''' against the current directory of the process, not necessarily the program folder.
     ''' </summary>
-    Public Const ITEXTSHARPDLL As String = "itextsharp.dll"
+    Public Const ITEXTSHARPDLL As String = "iTextSharp.LGPLv2.Core.dll"
     '------------------------------
     '共通
     '------------------------------

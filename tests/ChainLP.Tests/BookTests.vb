@@ -1,0 +1,58 @@
+''' <summary>
+''' PDF (画像PDF / iTextSharp結合) と LRF の出力、入力としての読み戻し、巻の分割
+''' </summary>
+Public Class BookTests
+    Private Shared Function WriteBook(ByVal dir As String, ByVal outFile As String, ByVal bITextSharp As Boolean, Optional ByVal splitLine As Integer = 0) As Boolean
+        Using frm As frmMain = OpenMain(dir)
+            frm.txtTitle.Text = "題名" : frm.txtAuthor.Text = "著者"
+            frm.gridDir.Rows(1).Cells(2).Value = "第二章"
+            frm.PdfiTextSharp = bITextSharp
+            If outFile.EndsWith(".lrf") Then frm.radLrf.Checked = True Else frm.radPDF.Checked = True
+            frm.chkSplitDoc.Checked = splitLine > 0
+            frm.intSplitDocLine = splitLine
+            frm.DOC_DocInfo.Title = "題名" : frm.DOC_DocInfo.Author = "著者"
+            Return frm.Image2DocFile(dir, frm.gridDir, outFile)
+        End Using
+    End Function
+
+    <Theory>
+    <InlineData("book.pdf", False, frmMain.ePdfReadMode.Direct)>
+    <InlineData("book.pdf", False, frmMain.ePdfReadMode.iTextSharp)>
+    <InlineData("vbook.pdf", True, frmMain.ePdfReadMode.Direct)>
+    <InlineData("book.lrf", False, frmMain.ePdfReadMode.Direct)>
+    Public Sub BookReadsBackWithItsPages(ByVal name As String, ByVal bITextSharp As Boolean, ByVal mode As frmMain.ePdfReadMode)
+        Dim dir As String = MakeFolder({"1.png", "2.png", "3.png"})
+        Dim book As String = Path.Combine(MakeFolder({}), name)
+        Assert.True(WriteBook(dir, book, bITextSharp))
+        frmMain.intPdfReadMode = mode
+        bBatch = True
+        Try
+            Using frm As New frmMain
+                frm.Show()
+                frm.SetInputFile(book)
+                Assert.Equal(3, frm.gridDir.RowCount)
+                frm.SetRowSelection()
+                Assert.NotNull(frm.m_Preview)
+            End Using
+        Finally
+            bBatch = False
+            frmMain.intPdfReadMode = frmMain.ePdfReadMode.iTextSharp
+        End Try
+        If name.EndsWith(".pdf") Then
+            Dim raw As String = System.Text.Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(book))
+            Assert.Contains("/Outlines", raw)
+        Else
+            Dim info As New CDocInfo
+            Assert.True(New CLRFdump().LoadLRF(book, info, New ArrayList))
+            Assert.Equal("著者", info.Author)
+        End If
+    End Sub
+
+    <Fact>
+    Public Sub SplitLineMakesVolumes()
+        Dim dir As String = MakeFolder({"1.png", "2.png", "3.png"})
+        Dim outDir As String = MakeFolder({})
+        Assert.True(WriteBook(dir, Path.Combine(outDir, "b.pdf"), False, 2))
+        Assert.Equal({"b_001.pdf", "b_002.pdf"}, Directory.GetFiles(outDir).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray)
+    End Sub
+End Class
