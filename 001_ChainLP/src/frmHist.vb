@@ -127,4 +127,34 @@ Public Class frmHist
         If SelectMode = 0 Then objOwner.SetHist(m_Level.Black, m_Level.Gray, m_Level.White)
 
     End Sub
+
+    ''' <summary>
+    ''' ヒストグラムを上部(y 0-120)に最大値で正規化して描き、y 125-150 の帯に
+    ''' Black/Gray/White のマーカー(x = レベル値から幅10px)を描く。値 i の棒はマーカーの中央 x = i + 5。
+    ''' </summary>
+    Private Sub pnlHist_Paint(ByVal sender As Object, ByVal e As PaintEventArgs)
+        Dim gr As Graphics = e.Graphics
+        If hist IsNot Nothing AndAlso hist.Length > 0 Then
+            Dim max As Long = 1
+            For i As Integer = 0 To Math.Min(255, hist.Length - 1)
+                If hist(i) > max Then max = hist(i)
+            Next
+            For i As Integer = 0 To Math.Min(255, hist.Length - 1)
+                Dim h As Integer = CInt(hist(i) * 120 \ max)
+                If h > 0 Then gr.DrawLine(Pens.DimGray, i + 5, 121, i + 5, 121 - h)
+            Next
+        End If
+        If m_Level Is Nothing Then Exit Sub
+        gr.DrawLine(Pens.Silver, 0, 124, pnlHist.ClientSize.Width, 124)
+        DrawMarker(gr, m_Level.Black, Brushes.Black)
+        DrawMarker(gr, m_Level.Gray, Brushes.Gray)
+        DrawMarker(gr, m_Level.White, Brushes.White)
+    End Sub
+
+    Private Shared Sub DrawMarker(ByVal gr As Graphics, ByVal x As Integer, ByVal br As Brush)
+        ' 先端がマーカーの中央に来る上向きの三角
+        Dim pt() As Point = {New Point(x + 5, 125), New Point(x + 10, 150), New Point(x, 150)}
+        gr.FillPolygon(br, pt)
+        gr.DrawPolygon(Pens.Black, pt)
+    End Sub
 End Class

@@ -84,12 +84,18 @@ Partial Public Class frmMain
 
 #Region "ツール"
     Private Sub mnuToolLRF_Click(sender As Object, e As EventArgs) Handles mnuToolLRF.Click
-
+        If bBusy Then Exit Sub
+        Dim frm As New frmLRFEdit
+        frm.ShowDlg(Me)
+        frm.Dispose()
     End Sub
 
 
     Private Sub mnuKindle_Click(sender As Object, e As EventArgs) Handles mnuKindle.Click
-
+        If bBusy Then Exit Sub
+        Dim frm As New frmKindleEditor
+        frm.ShowDlg(Me)
+        frm.Dispose()
     End Sub
 
 

@@ -522,6 +522,7 @@ Partial Public Class frmMain
         btnPrev.Enabled = True : btnNext.Enabled = True
         mnuEditPrev.Enabled = True : mnuEditNext.Enabled = True
         If fOutline.Visible Then fOutline.txtOutline.Text = outline
+        If fTriming.Visible Then fTriming.RefreshValue()
         If fViewText.Visible Then ViewText()
         labMessage.Text = CStr(row.Cells(1).Value) & " (" & src.Width & "x" & src.Height & ")"
         If Not bFitPreview Then pnlPreviewInner.Bounds = New Rectangle(0, 0, m_Preview.Width, m_Preview.Height)
