@@ -149,27 +149,24 @@ Public Class CLRF
         EndObj()
 
         ' 目次: {件数, 各項目の相対位置, 項目 (ページID, ブロックID, 長さ, UTF-16LE)}
-        Dim tocID As UInteger = 0, tocOffset As UInteger = 0
         Dim marks As Integer() = order.Where(Function(p) Outlines(p) <> "").ToArray
-        If marks.Length > 0 Then
-            Dim ms As New MemoryStream
-            Dim tw As New BinaryWriter(ms)
-            tw.Write(CUInt(marks.Length))
-            Dim ofs As Integer = 0
-            For Each p As Integer In marks
-                tw.Write(CUInt(ofs))
-                ofs += 10 + Outlines(p).Length * 2
-            Next
-            For Each p As Integer In marks
-                tw.Write(PageIDs(p)) : tw.Write(BlockIDs(p))
-                tw.Write(CUShort(Outlines(p).Length * 2)) : tw.Write(Encoding.Unicode.GetBytes(Outlines(p)))
-            Next
-            tocID = NextID : NextID += 1UI
-            tocOffset = CUInt(fs.Position)
-            BeginObj(tocID, &H1E)
-            Stream(&H51, ms.ToArray)
-            EndObj()
-        End If
+        Dim ms As New MemoryStream
+        Dim tw As New BinaryWriter(ms)
+        tw.Write(CUInt(marks.Length))
+        Dim ofs As Integer = 0
+        For Each p As Integer In marks
+            tw.Write(CUInt(ofs))
+            ofs += 10 + Outlines(p).Length * 2
+        Next
+        For Each p As Integer In marks
+            tw.Write(PageIDs(p)) : tw.Write(BlockIDs(p))
+            tw.Write(CUShort(Outlines(p).Length * 2)) : tw.Write(Encoding.Unicode.GetBytes(Outlines(p)))
+        Next
+        Dim tocID As UInteger = NextID : NextID += 1UI
+        Dim tocOffset As UInteger = CUInt(fs.Position)
+        BeginObj(tocID, &H1E)
+        Stream(&H51, ms.ToArray)
+        EndObj()
 
         Dim indexOffset As Long = fs.Position
         For Each e As UInteger() In Index.Concat(order.Select(Function(p) PicIndex(p)))

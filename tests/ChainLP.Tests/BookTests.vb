@@ -55,4 +55,22 @@ Public Class BookTests
         Assert.True(WriteBook(dir, Path.Combine(outDir, "b.pdf"), False, 2))
         Assert.Equal({"b_001.pdf", "b_002.pdf"}, Directory.GetFiles(outDir).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray)
     End Sub
+    <Fact>
+    Public Sub LrfEditWritesNewTitle()
+        Dim dir As String = MakeFolder({"1.png", "2.png"})
+        Dim book As String = Path.Combine(dir, "b.lrf")
+        Try
+            Assert.Equal(0, Program.RunBatch({dir, book, "とても長い元の題名です", "", "著者", "", "default", "graphics"}))
+        Finally
+            bBatch = False
+        End Try
+        Dim lrf As New CLRFdump, info As New CDocInfo
+        Assert.True(lrf.LoadLRF(book, info, New ArrayList))
+        info.Title = "新題"
+        Assert.True(lrf.UpdateLRF(info, True, True, False))
+        Dim info2 As New CDocInfo
+        Assert.True(New CLRFdump().LoadLRF(book, info2, New ArrayList))
+        Assert.Equal("新題", info2.Title)
+        Assert.True(File.Exists(book & ".bak") Or File.Exists(Path.ChangeExtension(book, ".bak")))
+    End Sub
 End Class
