@@ -44,7 +44,7 @@ Public Class WebTests
                 bmp.Save(Path.Combine(Root, "amazon/吾輩は猫である.jpg"), ImageFormat.Jpeg)
             End Using
 
-            Dim script As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/webproxy/webproxy.py"))
+            Dim script As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(Site).Assembly.Location), "../../../../../stubs/webproxy/webproxy.py"))
             proc = Process.Start(New ProcessStartInfo("python3", """" & script & """ " & Port & " --root """ & Root & """") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
             For i As Integer = 1 To 100
                 Try
