@@ -273,7 +273,7 @@ Public Class CPDFdump
                 EncoderParameters.Param(1) = New Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Quality, CLng(quality))
                 dstFileName = IO.Path.ChangeExtension(dstFileName, ".jpg")
                 Try
-                    bmp.Save(g.YenMark(path) & dstFileName, ImageCodecInfo, EncoderParameters)
+                    bmp.Save(IO.Path.Combine(path, dstFileName), ImageCodecInfo, EncoderParameters)
                     bmp.Dispose()
                 Catch ex As Exception
                     Return False
@@ -302,7 +302,7 @@ Public Class CPDFdump
                 End If
                 dstFileName = IO.Path.ChangeExtension(dstFileName, ".tif")
                 Try
-                    bmp.Save(g.YenMark(path) & dstFileName, ImageCodecInfo, EncoderParameters)
+                    bmp.Save(IO.Path.Combine(path, dstFileName), ImageCodecInfo, EncoderParameters)
                     bmp.Dispose()
                 Catch ex As Exception
                     Return False

@@ -73,4 +73,18 @@ Public Class BookTests
         Assert.Equal("新題", info2.Title)
         Assert.True(File.Exists(book & ".bak") Or File.Exists(Path.ChangeExtension(book, ".bak")))
     End Sub
+    <Fact>
+    Public Sub PdfPagesSaveAsFiles()
+        Dim dir As String = MakeFolder({"1.png", "2.png", "3.png"})
+        Dim pdf As String = Path.Combine(MakeFolder({}), "b.pdf")
+        Assert.True(WriteBook(dir, pdf, False))
+        Dim outDir As String = MakeFolder({})
+        Using frm As New frmMain
+            For Each item As String In CPDFdump.LoadPDF(pdf)
+                Dim sp() As String = item.Split(","c)
+                Assert.True(CPDFdump.SaveFile(frm, pdf, sp(0), CInt(sp(1)), outDir, CPDFdump.eMixMode.jpeg, False, False, False, False, 0, Drawing2D.InterpolationMode.Bilinear, frmMain.eAnalyzePrio.None, 80, False))
+            Next
+        End Using
+        Assert.Equal(3, Directory.GetFiles(outDir, "*.jpg").Length)
+    End Sub
 End Class
