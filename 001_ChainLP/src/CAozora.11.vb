@@ -239,7 +239,7 @@ Partial Public Class CAozora
                     g.DrawString(s, fnt, br, x, y, sf)
                     Return
                 End If
-                Dim m As Single = fnt.SizeInPoints * g.DpiY / 72
+                Dim m As Single = If(g.PageUnit = GraphicsUnit.Point, fnt.SizeInPoints, fnt.SizeInPoints * g.DpiY / 72)
                 For Each c As String In s
                     Dim bRT As Boolean = CAozora.IsAokinRT(c), bK As Boolean = CAozora.IsAokinR(c)
                     If CAozora.IsAokinRole(c) OrElse ((Not CAozora.IsZenkaku(c) OrElse CAozora.IsTatemoji(c)) And Not (bRT Or bK)) Then

@@ -737,7 +737,7 @@ Public Class frmAozoraBatch
                 Cursor.Current = Cursors.WaitCursor
 
                 ' The list file is left in place for BatchLP.exe to read.
-                Dim outName As String = g.YenMark(Path.GetTempPath) & "tmp_" & Now.ToString("yyyymmdd_HHMMss") & ".lst"
+                Dim outName As String = g.YenMark(Path.GetTempPath) & "tmp_" & Now.ToString("yyyyMMdd_HHmmss") & ".lst"
 
                 sFileWrite = New StreamWriter(outName, False)
 

@@ -396,18 +396,24 @@ Partial Public Class frmMain
             ' This assumes Controls(1) of the preview dialog is its toolbar and item 0 is its
             ' print button. The button is replaced with a copy that runs mnuFileTextPrint_Click,
             ' so printing from the preview goes through the same printer and paper selection.
-            Dim ts As ToolStrip = CType(ppvdlg.Controls(1), ToolStrip)
-            topimg = ts.Items(0).Image
-
+            Dim ts As ToolStrip = TryCast(ppvdlg.Controls(1), ToolStrip)
             Dim tsb As ToolStripButton = New ToolStripButton
-            tsb.DisplayStyle = ToolStripItemDisplayStyle.Image
-            tsb.Image = ts.Items(0).Image
-            tsb.ImageTransparentColor = ts.Items(0).ImageTransparentColor
-            tsb.Name = ts.Items(0).Name
-            tsb.Size = ts.Items(0).Size
-            tsb.Text = ts.Items(0).Text
-            ts.Items.RemoveAt(0)
-            ts.Items.Insert(0, tsb)
+            If ts IsNot Nothing Then
+                topimg = ts.Items(0).Image
+                tsb.DisplayStyle = ToolStripItemDisplayStyle.Image
+                tsb.Image = ts.Items(0).Image
+                tsb.ImageTransparentColor = ts.Items(0).ImageTransparentColor
+                tsb.Name = ts.Items(0).Name
+                tsb.Size = ts.Items(0).Size
+                tsb.Text = ts.Items(0).Text
+                ts.Items.RemoveAt(0)
+                ts.Items.Insert(0, tsb)
+            Else
+                ' Mono: ツールバーは ToolBar で、先頭の印刷ボタンは何もしないので、こちらの印刷につなぐ
+                For Each tb As ToolBar In ppvdlg.Controls.OfType(Of ToolBar)()
+                    AddHandler tb.ButtonClick, Sub(s, ev) If ev.Button Is tb.Buttons(0) Then mnuFileTextPrint_Click(s, ev)
+                Next
+            End If
             AddHandler tsb.Click, AddressOf mnuFileTextPrint_Click
             ppvdlg.ShowDialog(Me)
             ' The handler is detached once the dialog closes, so the button does not keep a
@@ -463,6 +469,13 @@ ByVal e As PrintPageEventArgs)
                 cw = e.PageBounds.Height
                 ch = e.PageBounds.Width
         End Select
+        ' Mono の印刷用 Graphics (libgdiplus の PostScript) は文字だけをポイント単位で置くので、
+        ' 印刷 (プレビュー以外) では用紙 (1/100 インチ) をポイントにして、ポイント単位で描く
+        If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not CType(sender, PrintDocument).PrintController.IsPreview Then
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            cw = cw * 72 \ 100
+            ch = ch * 72 \ 100
+        End If
 
         Dim rateWidth As Single = CSng(cw / Aozora.PageWidth)
         Dim rateHeight As Single = CSng(ch / Aozora.PageHeight)

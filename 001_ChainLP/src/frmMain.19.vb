@@ -646,6 +646,7 @@ Partial Public Class frmMain
         Dim bTextBook As Boolean = (tabPreview.SelectedIndex = 1 And (m_ConvMode = CImage2Doc.eOutputMode.ePub Or m_ConvMode = CImage2Doc.eOutputMode.Mobi))
         If bIsAozoraText And OutputMode = eOutputMode.PDF And PdfAozoraPrint Then
             mnuFileTextPrint_Click(sender, e)
+            m_LastConvResult = True
             Exit Sub
         End If
 

@@ -773,7 +773,8 @@ DLListStope:
                         End If
                     Else
                         ' Nested chapter loads stop here, leaving the pages for the calling list
-                        ' branch.
+                        ' branch. The list branch reads each page's source file from pnlDir.Tag.
+                        Me.pnlDir.Tag = file
                         Exit Sub
                     End If
                     bIsAozoraText = True
