@@ -345,7 +345,6 @@ Partial Public Class CAozora
             doc.AddCreator(docInfo.Creator)
 
             '２０１４．２．３マニュアルの右起こし・左起こしを入れる
-            '右綴じと左綴じが逆だった(修正)
             If fileInfo.DirectionR2L Then
                 writer.ViewerPreferences = PdfWriter.DirectionR2L
             Else

@@ -231,8 +231,8 @@ Partial Public Class CAozora
             End Sub
 
             ''' <summary>
-            ''' 縦書きの描画。Mono(libgdiplus)の DirectionVertical は文字列ごと90°回すだけで全角文字まで
-            ''' 横倒しになる(縦書きが描けない不具合の修正)。Monoでは PDF出力と同じ規則で1文字ずつ描く
+            ''' 縦書きの描画。Mono(libgdiplus)の DirectionVertical は文字列ごと90°回すだけなので、
+            ''' Monoでは PDF出力と同じ規則で1文字ずつ描く
             ''' </summary>
             Friend Shared Sub TateDrawString(ByVal g As Graphics, ByVal s As String, ByVal fnt As Font, ByVal br As Brush, ByVal x As Single, ByVal y As Single, ByVal sf As StringFormat)
                 If Type.GetType("Mono.Runtime") Is Nothing Then

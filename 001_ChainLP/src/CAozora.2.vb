@@ -220,7 +220,7 @@ Partial Public Class CAozora
             RubiHeight = CInt(szRubi.Height)
 
         End If
-        'Mono(libgdiplus)のMeasureStringはGDI+の左右1/6emの余白を含まず、縦書きのルビが親文字に重なる(修正)
+        'Mono(libgdiplus)のMeasureStringはGDI+の左右1/6emの余白を含まないので加える
         If Type.GetType("Mono.Runtime") IsNot Nothing Then
             For i = 0 To 9
                 TextFont(i).Width += CInt(TextFont(i).Font.SizeInPoints * REZ / 216)
@@ -385,7 +385,7 @@ Partial Public Class CAozora
 
         curPage.bTategaki = Text_Tategaki
         ResetFontSize(curPage.bTategaki)
-        curPage.NewDangumi() '書字方向の設定前に開始位置を決めていて、ヘッダーのない縦書きの1行目が左端に置かれ改ページしていた(修正)
+        curPage.NewDangumi()
 
         'テキスト分析
 
@@ -1760,7 +1760,6 @@ Partial Public Class CAozora
                                                             sp2 = InStr(bAozoraTag, "、")
                                                             If sp1 > 0 And sp2 > 0 Then
                                                                 gs = bAozoraTag.Substring(sp1, sp2 - sp1 - 1)
-                                                                '「、」の後の水準コードを渡さず、NumTableを引けなかった(修正)
                                                                 curPage.SetGaijiText(gs, gaijiTable, "", bAozoraTag.Substring(sp2))
                                                                 bKome = False
                                                             End If
@@ -1911,7 +1910,7 @@ Partial Public Class CAozora
 
                                                                     gaijiBytes = System.Text.Encoding.Unicode.GetBytes(gaijiChar)
 
-                                                                    hex0 = Hex(gaijiBytes(0)).PadLeft(2, "0"c) 'PadRightで0x10未満が逆の桁になっていた(修正)
+                                                                    hex0 = Hex(gaijiBytes(0)).PadLeft(2, "0"c)
                                                                     hex1 = Hex(gaijiBytes(1)).PadLeft(2, "0"c)
 
                                                                     Console.WriteLine(Pages.Count & "P - 記号:" & bAozoraGaiji & " = u" & hex1 & hex0)

@@ -514,7 +514,6 @@ Partial Public Class CAozora
         If bForce = False AndAlso prevPage IsNot Nothing AndAlso prevPage.IsNull Then
             prevPage.MojiList.Clear()
             prevPage.NewDangumi()
-            '挿絵待ちを残したまま戻り、見つからない挿絵が2つ以上あるとSetPostProcが無限ループした(修正)
             If bFigure And Text_AozoraTag Then Return SetFigure(prevPage, bInnerFigureOk)
             Return prevPage
         End If

@@ -243,7 +243,7 @@ Partial Public Class CAozora
                         Dim dif As Integer = Right - Parent.yohakuR - ((Parent.TextFont(Parent.TextSize).Width + Parent.TextFont(Parent.TextSize).SkipWidth) * (Jiage + 2)) - mj.cur.X
 
                         '左を超えないように制御
-                        If mjTop.cur.X + dif < Left + Parent.yohakuL Then 'cur.Yと比べていた(修正)
+                        If mjTop.cur.X + dif < Left + Parent.yohakuL Then
                             dif = mjTop.cur.X - (Left + Parent.yohakuL)
                         End If
 
@@ -258,7 +258,7 @@ Partial Public Class CAozora
                             Dim il As Integer
                             For il = RubiList.Count - 1 To 0 Step -1
                                 With CType(RubiList(il), CMoji)
-                                    If Not (.cur.Y > y - Parent.TextFont(.TextSize).Height * 1.5) Then Exit For '行の上のルビでなく下を見ていた(修正)
+                                    If Not (.cur.Y > y - Parent.TextFont(.TextSize).Height * 1.5) Then Exit For
                                     .cur.X += dif
                                 End With
                             Next
@@ -287,7 +287,7 @@ Partial Public Class CAozora
             If bTategaki Then
                 bNextPage = cur.X < Left + Parent.yohakuL
             Else
-                bNextPage = cur.Y > Bottom - Parent.yohakuD - (Parent.TextFont(Parent.TextSize).Height + Parent.TextFont(Parent.TextSize).SkipHeight) '右余白と幅で判定していた(修正)
+                bNextPage = cur.Y > Bottom - Parent.yohakuD - (Parent.TextFont(Parent.TextSize).Height + Parent.TextFont(Parent.TextSize).SkipHeight)
             End If
             ' DanNum counts the sections on the page. True is returned only when all DanGumi
             ' sections are full, and DanNum wraps to 0. With DanGumi 2, the first overflow calls

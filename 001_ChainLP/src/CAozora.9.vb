@@ -347,7 +347,7 @@ Partial Public Class CAozora
                         If bTategaki = True Then
                             AoDrawString(g, driveMoji.s, SubFont, brush_fore, driveMoji.cur.X, driveMoji.cur.Y + cHeight * (1 - Parent.Text_BuretteHoseiF) * 0.5, False, sf, 0, 0)
                         Else
-                            AoDrawString(g, driveMoji.s, SubFont, brush_fore, driveMoji.cur.X + cWidth * (1 - Parent.Text_BuretteHoseiF) * 0.5, driveMoji.cur.Y + cHeight * (1 - Parent.Text_BuretteHoseiF), False, Nothing, 0, 0) '横書きの返り点がY座標の掛け算でページ上端に出ていた(修正)
+                            AoDrawString(g, driveMoji.s, SubFont, brush_fore, driveMoji.cur.X + cWidth * (1 - Parent.Text_BuretteHoseiF) * 0.5, driveMoji.cur.Y + cHeight * (1 - Parent.Text_BuretteHoseiF), False, Nothing, 0, 0)
                         End If
                     ElseIf driveMoji.bNinoji = True AndAlso Parent.Text_OdorijiImage = True AndAlso My.Resources.ni Is Nothing = False Then
                         ' The image is fitted into the cell by the smaller scale ratio and centred
@@ -912,7 +912,6 @@ Partial Public Class CAozora
                 Next
                 ' Only the last group is inflated by a
                 ' quarter cell on each side. Frames drawn inside the loop are not inflated.
-                '横書きでは最後の囲みが描かれなかった(修正)
                 If pt0.IsEmpty = False Then
                         Dim rect As Rectangle = Rectangle.FromLTRB( _
                                                  Math.Min(pt0.X, pt1.X), _

@@ -396,7 +396,7 @@ Partial Public Class CAozora
                     bHenyaku = True
                 ElseIf (S IsNot Nothing) _
                         AndAlso (S.Length > 0) _
-                        AndAlso IsZenkaku(Left(S, 1)) Then 'Asc<0 は2バイト系コードページ頼みで、Monoでは表題が取れない(修正)
+                        AndAlso IsZenkaku(Left(S, 1)) Then
                     ArrTitle.Add(S)
                 End If
             Else

@@ -36,7 +36,7 @@ Public Class CAozoraSerch
             If (bRuby AndAlso Not LCase(IO.Path.GetFileNameWithoutExtension(ff)).Contains("_ruby")) Then Continue For
 
             Dim FileList As Object = Arc.GetArchiveList(Arc.eArcMode.Zip, rOwner.Handle, ff)
-            If TypeOf FileList Is String Then Continue For 'エラー文字列をArrayListにCTypeして例外になっていた(修正)
+            If TypeOf FileList Is String Then Continue For
             Dim FileLoop As Arc.INDIVIDUALINFO
             For Each FileLoop In CType(FileList, ArrayList)
 
@@ -77,7 +77,7 @@ Public Class CAozoraSerch
     ''' </summary>
     Public Shared Sub GetAozoraArcList(ByRef rOwner As frmMain, ByRef list As ArrayList, file As String, arcMode As Arc.eArcMode)
         Dim FileList As Object = Arc.GetArchiveList(arcMode, rOwner.Handle, file)
-        If TypeOf FileList Is String Then Exit Sub 'エラー文字列をArrayListにCTypeして例外になっていた(修正)
+        If TypeOf FileList Is String Then Exit Sub
         Dim FileLoop As Arc.INDIVIDUALINFO
         For Each FileLoop In CType(FileList, ArrayList)
             Select Case LCase(Path.GetExtension(FileLoop.szFileName))
@@ -93,7 +93,7 @@ Public Class CAozoraSerch
                     oText.bMemoDelete = rOwner.TextAozora_MemoDelete         '［＃注記］を削除
                     oText.bZipKakko = rOwner.bZipKakko              'ルビ括弧を｜｛｝から｛（）に
 
-                    If oText.ReadText(rOwner, Nothing, CType(arcMode, frmMain.eFileMode), file, FileLoop.szFileName, FileLoop.dwOriginalSize, Nothing, True, Nothing) Then 'LZipTextFile(Zip固定)だった(修正)
+                    If oText.ReadText(rOwner, Nothing, CType(arcMode, frmMain.eFileMode), file, FileLoop.szFileName, FileLoop.dwOriginalSize, Nothing, True, Nothing) Then
                         Dim toAdd As sAozoraArc
                         toAdd.File = file
                         toAdd.ArcFile = FileLoop.szFileName

@@ -202,7 +202,7 @@ Public Class CTextAozora
                 Dim ArcLen As UInteger = alist(0).ArcLen
                 alist.Clear()
                 Return ReadText(rOwner, Nothing, Me.FileMode, _
-                                            file, ArcFile, ArcLen, rProgressBar, False, log) 'Zip固定だった(LHA/RARが読めない不具合の修正)
+                                            file, ArcFile, ArcLen, rProgressBar, False, log)
 
             Case frmMain.eFileMode.Text
                 Me.ErrMsg = "対応していないデータ形式です。"
@@ -267,7 +267,7 @@ Public Class CTextAozora
         Me.FileMode = frmMain.eFileMode.XML
         Lines.Clear()
 
-        If rProgressBar Is Nothing Then rProgressBar = New ToolStripProgressBar 'Nothing(バッチ等)で落ちていた(修正)
+        If rProgressBar Is Nothing Then rProgressBar = New ToolStripProgressBar
         rProgressBar.Value = 0
         rProgressBar.Maximum = RssList.Count
         rProgressBar.Visible = True
@@ -1279,7 +1279,7 @@ LABEXIT:
                             ' double-byte chars give such values under a double-byte system code
                             ' page. Other non-empty lines are only remembered as the latest
                             ' TitleBk.
-                            If CAozora.IsZenkaku(Microsoft.VisualBasic.Left(line, 1)) Then 'Asc<0 はMonoで真にならない(修正)
+                            If CAozora.IsZenkaku(Microsoft.VisualBasic.Left(line, 1)) Then
                                 lst.Add(line)
                             Else
                                 TitleBk = line
@@ -1760,7 +1760,6 @@ LABEXIT:
         End If
 
         Console.WriteLine("出力を行います。")
-        'タイトル・著者がXMLエスケープされていなかった(修正)
         title = Security.SecurityElement.Escape(title) : author = Security.SecurityElement.Escape(author)
 
         Dim guid As String = System.Guid.NewGuid.ToString
@@ -1850,7 +1849,7 @@ LABEXIT:
         Catch ex As Exception
             Return ""
         End Try
-        sw.Write("application/epub+zip") '改行が付いていた(修正)
+        sw.Write("application/epub+zip")
         sw.Close()
         sw.Dispose()
         Return Pfile
@@ -2043,7 +2042,7 @@ LABEXIT:
             End If
 
             If System.IO.Path.GetExtension(tMidashi) = ".xhtml" Then
-                sw.WriteLine("<p><a href=""" & System.IO.Path.GetFileName(tMidashi) & """>" & fmt & "</a></p>") 'content/content/ を指していた(修正)
+                sw.WriteLine("<p><a href=""" & System.IO.Path.GetFileName(tMidashi) & """>" & fmt & "</a></p>")
                 iCnt += 1
             End If
         Next
@@ -2123,7 +2122,7 @@ LABEXIT:
         sw.WriteLine("  margin-top: " & marTop & ";")
         sw.WriteLine("  margin-bottom: " & marBottom & ";")
         sw.WriteLine("  margin-left: 0em;")
-        sw.WriteLine("  margin-right: " & marRight & ";") '既定値"0em"に"em"を足して"0emem"になっていた(修正)
+        sw.WriteLine("  margin-right: " & marRight & ";")
         sw.WriteLine("}")
 
         sw.WriteLine("p.center {")
@@ -2300,7 +2299,7 @@ LABEXIT:
                     End If
 
                     If bmp Is Nothing Then
-                        sw.WriteLine("<p>" & picFile & "</p>") '</P>はXHTMLで不正(修正)
+                        sw.WriteLine("<p>" & picFile & "</p>")
                         If log IsNot Nothing Then log.WriteLine(vbTab & "挿絵不明=" & picFile)
                         Console.WriteLine("　挿絵不明=" & picFile)
                     Else
@@ -2827,7 +2826,7 @@ LABEXIT:
             If bpos < 0 Then Exit Sub
 
             Dim oLine As cALine = Nothing
-            Dim iMin As Integer = 0 '前のルビの親文字まで遡り、東《ひがし》京《きょう》で前のルビが消えていた(修正)
+            Dim iMin As Integer = 0
             ' Scans children up to this one. A "｜" marks a base start, and a "《" seen after it
             ' means that bar was already used by an earlier ruby, so the bar is dropped.
             For Each aline As cALine In Me.Parent.Children
@@ -3548,7 +3547,6 @@ LABEXIT:
                             End If
                         End If
                     End If
-                    'ルビの後の1文字を素で書き、行末の親文字を二度書き・続くルビを落としていた(修正)。次の文字は次の周回で
                     i -= 1 : Continue For
                 End If
                 ret.Append(ach.s)
@@ -3586,7 +3584,6 @@ LABEXIT:
             If bItalic Then ret.Append("</span>")
             If bBold Then ret.Append("</span>")
 
-            'Monoの AppendLine は LF だけで、CRLF を2文字削る側(CreateIndexXhtmlFile)が本文末尾を欠いた(修正)
             If bCrlf Then ret.Append(vbCrLf)
         End Sub
     End Class
@@ -3764,7 +3761,7 @@ LABEXIT:
                 If memo.Contains("小書き濁点付き片仮名") Then
                     Dim s As String = memo.Replace("「", "").Replace("」", "")
                     s = s.Substring(s.Length - 1, 1)
-                    s = g.StrConvEX(g.StrConvEX(s, VbStrConv.Narrow) & "ﾞ", VbStrConv.Uppercase)
+                    s = g.StrConvEX(g.StrConvEX(s, VbStrConv.Narrow) & "ﾞ", VbStrConv.Wide)
                     Me.s = s
                     Me.size = -1
                     Return True

@@ -152,7 +152,7 @@ Public Class frmSelectFont
 
                     ' A .ttf that loads but whose first family name fails IsZenkaku is not listed
                     ' at all.
-                    'Mono(libgdiplus)はファミリー名を英語名で返すので、日本語名に限ると一つも載らない(修正)
+                    'Mono(libgdiplus)はファミリー名を英語名で返す
                     If CAozora.IsZenkaku(fname) Or Type.GetType("Mono.Runtime") IsNot Nothing Then
                         fname &= " [" & IO.Path.GetFileName(fc) & "]"
 
