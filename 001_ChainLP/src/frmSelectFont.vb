@@ -151,8 +151,7 @@ Public Class frmSelectFont
                     Dim fname As String = ffm.Name
 
                     ' A .ttf that loads but whose first family name fails IsZenkaku is not listed
-                    ' at all.
-                    'Mono(libgdiplus)はファミリー名を英語名で返す
+                    ' at all, except under Mono, which gives the English family names.
                     If CAozora.IsZenkaku(fname) Or Type.GetType("Mono.Runtime") IsNot Nothing Then
                         fname &= " [" & IO.Path.GetFileName(fc) & "]"
 
