@@ -162,7 +162,7 @@ Public Class frmThumb
         Select Case UCase(Me.cmbMimeText.Text)
             Case "PNG"
                 ext = "png"
-                mime = CImageConv.eMime.JPEG
+                mime = CImageConv.eMime.PNG
             Case "GIF"
                 ext = "gif"
                 mime = CImageConv.eMime.GIF
