@@ -3296,8 +3296,10 @@ LABEXIT:
                     Else
                         If vals(0).Contains("大見出し") Then
                             Me.Parent.SetTextSize(Me.Pos, vals(1).Length, 3)
+                            Me.Parent.Midashi = vals(1)
                         ElseIf vals(0).Contains("中見出し") Then
                             Me.Parent.SetTextSize(Me.Pos, vals(1).Length, 2)
+                            Me.Parent.Midashi = vals(1)
                         Else
                             Return False
                         End If

@@ -37,10 +37,11 @@ Public Class BatchLPTests
     <Fact>
     Public Sub TextKindWritesEpubHoldingTheText()
         Dim dir As String = MakeFolder({})
-        Dim txt As String = Work(dir, "aki.txt", "秋の山", "鈴木花子", "　秋の山は紅葉《もみじ》で燃えるようだった。")
+        Dim txt As String = Work(dir, "aki.txt", "秋の山", "鈴木花子", "第一章［＃「第一章」は大見出し］" & vbCrLf & "　秋の山は紅葉《もみじ》で燃えるようだった。")
         Dim epub As String = Path.Combine(dir, "aki.epub")
         Assert.Equal(0, Batch({txt, epub, "秋の山", "", "鈴木花子", "", "default", "text"}))
         Assert.Contains("で燃えるようだった。", Entries(epub, ".xhtml"))
+        Assert.Contains("<text>第一章</text>", Entries(epub, ".ncx"))
         Assert.Contains("<dc:title>秋の山</dc:title>", Entries(epub, ".opf"))
     End Sub
 
