@@ -69,7 +69,8 @@ Partial Public Class CNovelAnalyze
                         Next
                     Next
                 Loop
-                Dim rc As Rectangle = GetInkRect(Rectangle.FromLTRB(l * cs, t * cs, Math.Min((r + 1) * cs, Width), Math.Min((b + 1) * cs, Height)))
+                Dim rc As Rectangle = GetMinRect(Rectangle.FromLTRB(l * cs, t * cs, Math.Min((r + 1) * cs, Width) - 1, Math.Min((b + 1) * cs, Height) - 1))
+                rc.Width += 1 : rc.Height += 1
                 If rc.Width > NOVEL_除外ゴミサイズ Or rc.Height > NOVEL_除外ゴミサイズ Then
                     If bYokogaki Then rc = New Rectangle(rc.Y, rc.X, rc.Height, rc.Width)
                     parts.Add(rc)
@@ -142,25 +143,6 @@ Partial Public Class CNovelAnalyze
             i = root(i)
         Loop
         Return i
-    End Function
-
-    ''' <summary>
-    ''' rect 内のインクを囲む矩形 (幅・高さは画素数)。インクが無ければ Rectangle.Empty。
-    ''' </summary>
-    Private Function GetInkRect(ByVal rect As Rectangle) As Rectangle
-        Dim l As Integer = -1, t As Integer = -1, r As Integer = -1, b As Integer = -1
-        For iY As Integer = rect.Top To rect.Bottom - 1
-            For iX As Integer = rect.Left To rect.Right - 1
-                If BW(iX + iY * Width) Then
-                    If l = -1 OrElse l > iX Then l = iX
-                    If r < iX Then r = iX
-                    If t = -1 Then t = iY
-                    b = iY
-                End If
-            Next
-        Next
-        If l = -1 Then Return Rectangle.Empty
-        Return Rectangle.FromLTRB(l, t, r + 1, b + 1)
     End Function
 
     ''' <summary>
