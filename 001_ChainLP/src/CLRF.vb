@@ -21,7 +21,7 @@ Public Class CLRF
     Private PageIDs As New List(Of UInteger), BlockIDs As New List(Of UInteger), Outlines As New List(Of String)
 
     Public Function StartLRF(ByVal DocInfo As CDocInfo, ByVal Width As Integer, ByVal Height As Integer, ByVal R2L As Boolean, ByVal filename As String) As Boolean
-        Dim xml() As Byte = Encoding.Unicode.GetPreamble.Concat(Encoding.Unicode.GetBytes(GetXML(DocInfo))).ToArray
+        Dim xml() As Byte = CLRFdump.GetDocInfoBuff(CLRFdump.GetXML(DocInfo))
         Dim ms As New MemoryStream
         Dim z As New ZOutputStream(ms, zlibConst.Z_BEST_COMPRESSION)
         z.Write(xml, 0, xml.Length) : z.finish() : z.Close()
@@ -215,19 +215,4 @@ Public Class CLRF
         Return New Byte() {&H3, &HF5}.Concat(BitConverter.GetBytes(id)).ToArray
     End Function
 
-    ''' <summary>DocInfo XML (CLRFdump が読み、UpdateLRF が書くのと同じ要素)。</summary>
-    Private Shared Function GetXML(ByVal d As CDocInfo) As String
-        Dim e As Func(Of String, String, String) = Function(tag, v) vbCrLf & "<" & tag & ">" & CLRFdump.EncEntity(v) & "</" & tag & ">"
-        Dim r As Func(Of String, String, String, String) = Function(tag, v, reading) vbCrLf & "<" & tag & " reading=""" & CLRFdump.EncEntity(reading) & """>" & CLRFdump.EncEntity(v) & "</" & tag & ">"
-        Dim s As String = "<?xml version=""1.0"" ?>" & vbCrLf & "<Info version=""" & If(d.Version = "1.0", "1.0", "1.1") & """>" & vbCrLf & "<BookInfo>" _
-            & r("Title", d.Title, d.TitleReading) & r("Author", d.Author, d.AuthorReading) & e("BookID", d.BookID)
-        If d.Version = "1.1" Then s &= vbCrLf & "<ProductIdentifier>" & e("ISBNPrintable", d.ISBNPrintable) & e("ISBNValue", d.ISBNValue) & vbCrLf & "</ProductIdentifier>"
-        s &= r("Publisher", d.Publisher, d.PublisherReading) & r("Label", d.Label, d.LabelReading)
-        For Each c As String In {d.Category1, d.Category2, d.Category3}
-            If c <> "" Then s &= e("Category", c)
-        Next
-        Return s & e("Classification", d.Classification) & e("FreeText", d.FreeText) & vbCrLf & "</BookInfo>" & vbCrLf & "<DocInfo>" _
-            & e("Language", d.Language) & e("Creator", d.Creator) & e("CreationDate", d.CreationDate) & e("Producer", d.Producer) & e("Page", d.Page) _
-            & vbCrLf & "</DocInfo>" & vbCrLf & "</Info>" & vbCrLf
-    End Function
 End Class

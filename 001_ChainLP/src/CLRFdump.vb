@@ -1235,7 +1235,7 @@ Public Class CLRFdump
         Return txt
     End Function
 
-    Private Function GetDocInfoBuff(ByRef txt As String) As Byte()
+    Friend Shared Function GetDocInfoBuff(ByRef txt As String) As Byte()
 
         Dim ms As New System.IO.MemoryStream
         Dim ecs As Encoding = System.Text.Encoding.GetEncoding("UTF-16")
@@ -1263,7 +1263,7 @@ Public Class CLRFdump
     ''' <param name="DocInfo"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Private Function GetXML(ByRef DocInfo As CDocInfo) As String
+    Friend Shared Function GetXML(ByRef DocInfo As CDocInfo) As String
 
         Dim Out As String = "<?xml version=""1.0"" ?>"
         With DocInfo
@@ -1331,8 +1331,8 @@ Public Class CLRFdump
             Out += "</Classification>"
 
             Out += vbCrLf & "<FreeText>"
-            Out += EncEntity(.FreeText) & vbCrLf
-            Out += vbCrLf & "</FreeText>"
+            Out += EncEntity(.FreeText)
+            Out += "</FreeText>"
 
             Out += vbCrLf & "</BookInfo>"
 
