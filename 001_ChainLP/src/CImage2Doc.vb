@@ -123,7 +123,7 @@ Public Class CImage2Doc
     ''' calls.
     ''' </summary>
     Public Function StartDoc() As Boolean
-
+        Dim result As Boolean = True
 
         Select Case FileInfo.OutputMode
             Case eOutputMode.PDF
@@ -143,7 +143,7 @@ Public Class CImage2Doc
                         ' becomes "C:\out\book_00001.pdf".
                         basefilename = YenMark(IO.Path.GetDirectoryName(FileInfo.BaseFilename)) & IO.Path.GetFileNameWithoutExtension(FileInfo.BaseFilename) & FileInfo.strSplitBind & (i + 1).ToString(New String("0", FileInfo.intSplitCol)) & IO.Path.GetExtension(FileInfo.BaseFilename)
                     End If
-                    CType(objDoc(i), CPDF).StartPDF(DocInfo, FileInfo.DirectionR2L, basefilename, FileInfo.PdfZoomX, FileInfo.PdfZoomY, FileInfo.PdfVersion)
+                    If Not CType(objDoc(i), CPDF).StartPDF(DocInfo, FileInfo.DirectionR2L, basefilename, FileInfo.PdfZoomX, FileInfo.PdfZoomY, FileInfo.PdfVersion) Then result = False
                     ' Restores the shared title and ID after each volume, so the "(n/m)" suffixes
                     ' never pile up from one volume to the next.
                     DocInfo.BookID = _BookID : DocInfo.Title = _Title : DocInfo.TitleReading = _TitleReading
@@ -172,6 +172,7 @@ Public Class CImage2Doc
         ' Resets the page counter and volume index so the writing pass repeats the split decisions
         ' made while SetPdfPageInfo counted pages.
         intPageCount = 0 : intDocIndex = -1
+        Return result
     End Function
     ''' <summary>
     ''' Works only for PDF output, because objDoc holds CPDF objects only in that mode.
@@ -436,7 +437,7 @@ Public Class CImage2Doc
                 Case eOutputMode.PDF
                     CType(objDoc(i), CPDF).EndPDF()
                 Case eOutputMode.LRF
-                    CType(objDoc(i), CLRF).EndLRF(sstable)
+                    If Not CType(objDoc(i), CLRF).EndLRF(sstable) Then result = False
                 Case eOutputMode.Lha, eOutputMode.Zip, eOutputMode.SevenZip, eOutputMode.vPDF
                     If i > 0 Then Exit Select 'the first pass finishes every volume
                     If FileInfo.bZipLaterComp Or FileInfo.OutputMode = eOutputMode.vPDF Then
@@ -536,6 +537,7 @@ Public Class CImage2Doc
                             Try
                                 IO.File.Move(ArchiveFile, FinalFilename)
                             Catch ex As Exception
+                                result = False
                             End Try
                         End If
                         If IO.Directory.Exists(TempFolder) Then
@@ -585,7 +587,7 @@ Public Class CImage2Doc
                         End If
                     Else
                         Try
-                            WriteRecursionFile(ArcFilename, epubtmpdir)
+                            If Not WriteRecursionFile(ArcFilename, epubtmpdir) Then result = False
                         Catch ex As Exception
                             Dim msg As String
                             If g.EN Then msg = "ePub Error. Zip32j.dll and Zip32.dll not found." & vbCrLf & "Please be obtained from the following sites." & vbCrLf & _

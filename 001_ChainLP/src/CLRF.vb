@@ -133,8 +133,8 @@ Public Class CLRF
     ''' ページツリー, 目次, オブジェクトインデックスを書き、ヘッダを埋めて閉じる。
     ''' sstable(位置) = その位置に置く書き込み順のページ (1始まり、0番は未使用)。Nothing ならそのまま。
     ''' </summary>
-    Public Sub EndLRF(Optional ByVal sstable() As Integer = Nothing)
-        If fs Is Nothing Then Exit Sub
+    Public Function EndLRF(Optional ByVal sstable() As Integer = Nothing) As Boolean
+        If fs Is Nothing Then Return False
         Dim n As Integer = PageIDs.Count
         Dim order(n - 1) As Integer
         For p As Integer = 0 To n - 1
@@ -176,7 +176,8 @@ Public Class CLRF
         fs.Seek(&H18, SeekOrigin.Begin) : bw.Write(CULng(indexOffset))
         fs.Seek(&H44, SeekOrigin.Begin) : bw.Write(tocID) : bw.Write(tocOffset)
         bw.Close() : fs = Nothing
-    End Sub
+        Return True
+    End Function
 
     ''' <summary>書きかけのファイルを閉じて削除する。</summary>
     Public Sub EndCancel()

@@ -241,6 +241,9 @@ Public Class CPDFdump
         If Ext = ".tif" And (Not bFax Or bGrayscale) Then
             bImageConv = True '再圧縮を行う場合
         End If
+        If Ext = ".png" Then
+            bImageConv = True 'Flateは生データなので画像にする
+        End If
         Dim dstFileName As String = file
         If bRenum Then
             dstFileName = owner.strFileTop & Num.ToString(New String("0", owner.intFileNum)) & IO.Path.GetExtension(file)
@@ -302,7 +305,12 @@ Public Class CPDFdump
                 End If
                 dstFileName = IO.Path.ChangeExtension(dstFileName, ".tif")
                 Try
-                    bmp.Save(IO.Path.Combine(path, dstFileName), ImageCodecInfo, EncoderParameters)
+                    Try
+                        bmp.Save(IO.Path.Combine(path, dstFileName), ImageCodecInfo, EncoderParameters)
+                    Catch ex As NotImplementedException
+                        'インデックスカラーのTIFFを保存できない環境(libgdiplus)では同じ色の24bitで保存
+                        CImageConv.ConvImage24(bmp, 1.0F, 0.0F, bMulti).Save(IO.Path.Combine(path, dstFileName), System.Drawing.Imaging.ImageFormat.Tiff)
+                    End Try
                     bmp.Dispose()
                 Catch ex As Exception
                     Return False

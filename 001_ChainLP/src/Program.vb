@@ -15,10 +15,21 @@ Public Class Program
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
         SetLanguage(YenMark(GetAppPath) & frmMain.DEFAULT_INI)
-        If args.Length = 8 Then Return RunBatch(args)
-        If args.Length > 0 Then BatchInputFile = args(0)
+        If args.Length = 8 Then
+            args(0) = FullPath(args(0)) : args(1) = FullPath(args(1))
+            Return RunBatch(args)
+        End If
+        If args.Length > 0 Then BatchInputFile = FullPath(args(0))
         Application.Run(New frmMain)
         Return 0
+    End Function
+
+    ''' <summary>
+    ''' 引数のファイル・フォルダをフルパスにする(URLはそのまま)
+    ''' </summary>
+    Private Shared Function FullPath(ByVal s As String) As String
+        If s = "" Or s.Contains("://") Then Return s
+        Return Path.GetFullPath(s)
     End Function
 
     ''' <summary>
@@ -33,12 +44,11 @@ Public Class Program
         Dim log As New frmBatch
         Dim con As TextWriter = Console.Out
         Console.SetOut(New BatchWriter(con, log))
-        log.Show()
         Dim main As New frmMain
         main.ShowInTaskbar = False
         main.WindowState = FormWindowState.Minimized
         main.Show()
-        Dim ret As Integer = main.BatchConvert(args)
+        Dim ret As Integer = main.BatchConvert(args, log)
         main.Close()
         log.Close()
         Console.SetOut(con)
@@ -52,6 +62,7 @@ Public Class Program
         Inherits TextWriter
         Private con As TextWriter
         Private log As frmBatch
+        Private line As New System.Text.StringBuilder
         Public Sub New(ByVal con As TextWriter, ByVal log As frmBatch)
             Me.con = con
             Me.log = log
@@ -63,7 +74,12 @@ Public Class Program
         End Property
         Public Overrides Sub Write(ByVal value As Char)
             con.Write(value)
-            If value <> ControlChars.Cr And Not log.IsDisposed Then log.msg.AppendText(If(value = ControlChars.Lf, vbCrLf, CStr(value)))
+            If value = ControlChars.Lf Then
+                If Not log.IsDisposed Then log.AddMsg(line.ToString)
+                line.Clear()
+            ElseIf value <> ControlChars.Cr Then
+                line.Append(value)
+            End If
         End Sub
     End Class
 

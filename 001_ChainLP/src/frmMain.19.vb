@@ -239,16 +239,15 @@ Partial Public Class frmMain
     ''' ページの補正・分割・後トリミング・レベル・リサイズ・余白を行い、出力ページの画像を返す
     ''' </summary>
     Private Function ProcessImage(ByVal src As Bitmap, ByVal bPict As Boolean, ByVal rowIndex As Integer, ByVal rowCount As Integer) As List(Of Bitmap)
-        'ページ解析
-        If _chkAnaPrio_Checked And Not bIsAozoraText Then
-            Dim prio As eAnalyzePrio = If(bGlobalSetting, _cmdAnaPrio_SelectedIndex, If(bPict, DOC_AnalyzePrio_Pict, DOC_AnalyzePrio_Text))
-            PageAnalyze(src, Nothing, 0, 0.5, 0.5, 0, intAnaLevel, InterpolationOf(intInterpolationMode), prio, False)
-        End If
-
         Dim parts As List(Of Bitmap) = SplitPage(src, rowIndex)
         Dim ret As New List(Of Bitmap)
         For Each part As Bitmap In parts
             Dim bmp As Bitmap = part
+            'ページ解析 (回転・分割の後、各ページに)
+            If _chkAnaPrio_Checked And Not bIsAozoraText Then
+                Dim prio As eAnalyzePrio = If(bGlobalSetting, _cmdAnaPrio_SelectedIndex, If(bPict, DOC_AnalyzePrio_Pict, DOC_AnalyzePrio_Text))
+                PageAnalyze(bmp, Nothing, 0, 0.5, 0.5, 0, intAnaLevel, InterpolationOf(intInterpolationMode), prio, False)
+            End If
             '後トリミング
             Dim post As CLTRB = If(bPict, DOC_PostTrim_pict, DOC_PostTrim_text)
             If Not post.IsEmpty And Not (bPict And DOC_Figure_UnTrim) Then
@@ -794,7 +793,10 @@ Partial Public Class frmMain
 
         For pass As Integer = If(bPdf, 1, 2) To 2
             If pass = 2 And Not bPreview Then
-                doc.StartDoc()
+                If Not doc.StartDoc() Then
+                    doc.EndCancel()
+                    Throw New IOException(If(EN, "Cannot write : ", "書き込めません: ") & outFile)
+                End If
                 If bPdf Then
                     'PDFは1パス目で作った画像データを順に書き込む
                     For Each item As String In doc.PdfImageFiles
@@ -845,7 +847,8 @@ Partial Public Class frmMain
         If bPreview Then Return True
         Dim sstable() As Integer = Nothing
         If bSaddle Then sstable = CImage2Doc.GetSaddleStitching(_cmbRotateFlipType_SelectedIndex, rowCount, False)
-        Return doc.EndDoc(bIsMultiCore, sstable)
+        If Not doc.EndDoc(bIsMultiCore, sstable) Then Throw New IOException(If(EN, "Cannot write : ", "書き込めません: ") & outFile)
+        Return True
     End Function
 
     ''' <summary>
@@ -941,9 +944,9 @@ Partial Public Class frmMain
 
 #Region "バッチ"
     ''' <summary>
-    ''' バッチ: プロファイルを読み、入力を開き、出力する。0=成功
+    ''' バッチ: プロファイルを読み、入力を開き、出力する。0=成功。log はプロファイルの優先度で表示する
     ''' </summary>
-    Public Function BatchConvert(ByVal args() As String) As Integer
+    Friend Function BatchConvert(ByVal args() As String, Optional ByVal log As frmBatch = Nothing) As Integer
         Dim src As String = args(0), outFile As String = args(1)
         Dim ini As String = args(6)
         If ini = "" Or LCase(ini) = "default" Then ini = DEFAULT_INI
@@ -952,6 +955,7 @@ Partial Public Class frmMain
         GaijiTable.LoadINI(YenMark(GetAppPath) + GAIJI_INI)
         AccentTable.LoadINI(YenMark(GetAppPath) + ACCENT_INI)
         If File.Exists(ini) Then LoadINI(ini)
+        If log IsNot Nothing Then log.ShowBatch(Me)
         TextAozora = New CTextAozora(GaijiTable, AccentTable)
         If Not (src.StartsWith("http", StringComparison.OrdinalIgnoreCase) Or File.Exists(src) Or Directory.Exists(src)) Then
             Console.WriteLine(If(EN, "Input not found : ", "入力が見つかりません: ") & src)

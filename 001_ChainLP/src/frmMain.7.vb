@@ -907,6 +907,7 @@ EndLoad:
             ' removed when there is no preview text.
             If Me.txtAozora.Text = "" Then
                 If Me.tabPreview.TabCount = 2 Then
+                    Me.tabPreview.SelectedIndex = 0
                     Me.tabPreview.TabPages.Remove(Me.tabText)
                 End If
             Else
