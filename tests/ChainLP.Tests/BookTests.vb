@@ -2,8 +2,12 @@
 ''' PDF (画像PDF / iTextSharp結合) と LRF の出力、入力としての読み戻し、巻の分割
 ''' </summary>
 Public Class BookTests
-    Private Shared Function WriteBook(ByVal dir As String, ByVal outFile As String, ByVal bITextSharp As Boolean, Optional ByVal splitLine As Integer = 0) As Boolean
+    Private Shared Function WriteBook(ByVal dir As String, ByVal outFile As String, ByVal bITextSharp As Boolean, Optional ByVal splitLine As Integer = 0, Optional ByVal grayPng As Boolean = False) As Boolean
         Using frm As frmMain = OpenMain(dir)
+            If grayPng Then
+                frm.strDOC_Mime_Pict = "PNG" : frm.strDOC_Mime_text = "PNG"
+                frm.intDOC_Depth_Pict = 8 : frm.intDOC_Depth_text = 8
+            End If
             frm.txtTitle.Text = "題名" : frm.txtAuthor.Text = "著者"
             frm.gridDir.Rows(1).Cells(2).Value = "第二章"
             frm.PdfiTextSharp = bITextSharp
@@ -86,5 +90,25 @@ Public Class BookTests
             Next
         End Using
         Assert.Equal(3, Directory.GetFiles(outDir, "*.jpg").Length)
+    End Sub
+    <Fact>
+    Public Sub PdfFlatePagesSaveAsImagesInOriginalMode()
+        Dim dir As String = MakeFolder({"1.png", "2.png", "3.png"})
+        Dim pdf As String = Path.Combine(MakeFolder({}), "b.pdf")
+        Assert.True(WriteBook(dir, pdf, False, 0, True))
+        Dim outDir As String = MakeFolder({})
+        Using frm As New frmMain
+            For Each item As String In CPDFdump.LoadPDF(pdf)
+                Dim sp() As String = item.Split(","c)
+                Assert.True(CPDFdump.SaveFile(frm, pdf, sp(0), CInt(sp(1)), outDir, CPDFdump.eMixMode.mix, False, False, False, False, 0, Drawing2D.InterpolationMode.Bilinear, frmMain.eAnalyzePrio.None, 80, False))
+            Next
+        End Using
+        Dim files() As String = Directory.GetFiles(outDir)
+        Assert.Equal(3, files.Length)
+        For Each f As String In files
+            Using bmp As New Bitmap(f)
+                Assert.True(bmp.GetPixel(bmp.Width \ 2, bmp.Height \ 2).R < 128)
+            End Using
+        Next
     End Sub
 End Class
