@@ -282,7 +282,6 @@ Public Class CPDFdump
                     Return False
                 End Try
             Else
-                Dim ImageCodecInfo As System.Drawing.Imaging.ImageCodecInfo = CImageConv.GetEncoderInfo("image/tiff")
                 Dim EncoderParameters As New System.Drawing.Imaging.EncoderParameters(2)
                 If Depth = 24 Then
                     EncoderParameters.Param(0) = New Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.ColorDepth, 24)
@@ -305,12 +304,9 @@ Public Class CPDFdump
                 End If
                 dstFileName = IO.Path.ChangeExtension(dstFileName, ".tif")
                 Try
-                    Try
-                        bmp.Save(IO.Path.Combine(path, dstFileName), ImageCodecInfo, EncoderParameters)
-                    Catch ex As NotImplementedException
-                        'インデックスカラーのTIFFを保存できない環境(libgdiplus)では同じ色の24bitで保存
-                        CImageConv.ConvImage24(bmp, 1.0F, 0.0F, bMulti).Save(IO.Path.Combine(path, dstFileName), System.Drawing.Imaging.ImageFormat.Tiff)
-                    End Try
+                    Using fs As New FileStream(IO.Path.Combine(path, dstFileName), FileMode.Create, FileAccess.Write)
+                        CImageConv.SaveTiff(bmp, fs, EncoderParameters)
+                    End Using
                     bmp.Dispose()
                 Catch ex As Exception
                     Return False
