@@ -19,6 +19,7 @@ Partial Public Class CAozora
                 AoDrawImage(Nothing, bmp, New Rectangle(0, aoHeight - 1, 1, 1), New Rectangle(0, 0, 1, 1), True, True)
                 AoDrawImage(Nothing, bmp, New Rectangle(aoWidth - 1, 0, 1, 1), New Rectangle(0, 0, 1, 1), True, True)
                 AoDrawImage(Nothing, bmp, New Rectangle(aoWidth - 1, aoHeight - 1, 1, 1), New Rectangle(0, 0, 1, 1), True, True)
+                bmp.Dispose()
 
             End Sub
 
