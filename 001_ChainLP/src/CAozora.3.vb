@@ -284,17 +284,18 @@ Partial Public Class CAozora
             End If
 
             '空白開けする句読点の数を検索（次の行が終わった体なら次行は開ける）
-            If Not (LastChar <> "、" Or LastChar <> "，" Or LastChar <> "､" Or LastChar <> ",") Then
+            If LastChar <> "、" And LastChar <> "，" And LastChar <> "､" And LastChar <> "," Then
                 If (IsCharMode(LastChar) = eCharMode.Etc) Or _
                           LastChar = "-" Or _
                           LastChar = "+" Then
 
                     CntSymbol = 1
                     loopEnd = Math.Max(0, txt.Length - Text_BrokenLineSymbolCount - 1)
-                    For i = txt.Length - 2 To loopEnd
-                        If (IsCharMode(LastChar) = eCharMode.Etc) Or _
-                          LastChar = "-" Or _
-                          LastChar = "+" Then
+                    For i = txt.Length - 2 To loopEnd Step -1
+                        Dim c As String = txt.Substring(i, 1)
+                        If Not ((IsCharMode(c) = eCharMode.Etc) Or _
+                          c = "-" Or _
+                          c = "+") Then
                             Exit For
                         End If
                         CntSymbol += 1
@@ -338,7 +339,7 @@ Partial Public Class CAozora
 
     Private Function BrokenLine_EodOfStream(fn As StreamReader) As Boolean
         '改行が２行以上のときの調整
-        If Text_BrokenLine = False Or Text_AozoraTag = True Then
+        If (Text_BrokenLine = False Or Text_AozoraTag = True) And bPenClub = False And bYomouSyosetu = False Then
             Return fn.EndOfStream Or bExitAozora
         End If
 
@@ -606,7 +607,7 @@ Partial Public Class CAozora
                 txt = txt.Substring(0, p1 - 1) & "《" & wk & "》" & txt.Substring(p2)
             End If
             ' The search resumes just after this opening bracket.
-            p3 = p1 + 2
+            p3 = p1 + 1
 
         End While
 
