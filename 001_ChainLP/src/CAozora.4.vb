@@ -9,9 +9,12 @@ Partial Public Class CAozora
         Dim s As String
         Dim s2 As String
 
-        Do While txt.Contains("&#")
-            p1 = InStr(txt, "&#")
+        Dim pos As Integer = 1
+        Do While InStr(pos, txt, "&#") > 0
+            p1 = InStr(pos, txt, "&#")
             p2 = InStr(p1, txt, ";")
+            If p2 = 0 Then Exit Do
+            pos = p1 + 1
             ' For "&#65;" InStr gives p1 = 1 and p2 = 5 (1-based), so Substring(2, 2) yields "65".
             ' For "&#x41;" it yields "x41", which is read as hex &H41.
             s = txt.Substring(p1 + 1, p2 - p1 - 2)
@@ -21,12 +24,14 @@ Partial Public Class CAozora
                     ' Substring(0, p1 - 1) keeps everything before "&". Substring(p2) starts just
                     ' past ";" because p2 is 1-based.
                     txt = txt.Substring(0, p1 - 1) & s2 & txt.Substring(p2)
+                    pos = 1
                 Catch ex As Exception
                 End Try
-            ElseIf s.Substring(0, 1) = "x" Then
+            ElseIf s.StartsWith("x") Then
                 Try
                     s2 = ChrW(CInt("&H" & s.Substring(1)))
                     txt = txt.Substring(0, p1 - 1) & s2 & txt.Substring(p2)
+                    pos = 1
                 Catch ex As Exception
                 End Try
             End If
@@ -327,6 +332,8 @@ Partial Public Class CAozora
             For Each s In nLine
                 ret = ret.Replace(s, "")
             Next
+        Else
+            ret = line
         End If
 
         '半角数字2桁を全角に変換

@@ -2,9 +2,9 @@
 ''' 青空文庫テキストのページ組み (ルビ、禁則、改ページ) と出力
 ''' </summary>
 Public Class AozoraTests
-    Private Shared Function Layout(ByVal text As String) As CAozora
+    Private Shared Function Layout(ByVal text As String, Optional ByVal tate As Boolean = True) As CAozora
         Dim ao As New CAozora
-        ao.Text_Tategaki = True
+        ao.Text_Tategaki = tate
         Dim buf() As Byte = System.Text.Encoding.GetEncoding(932).GetBytes(text)
         Assert.True(ao.Text2Page(Nothing, buf, Arc.eArcMode.File, "t.txt", "", 0, New CGaiji, New CAccent, False, Nothing))
         Return ao
@@ -32,6 +32,20 @@ Public Class AozoraTests
         Dim ao As CAozora = Layout("題名" & vbCrLf & "著者名" & vbCrLf & vbCrLf & "前" & vbCrLf & "［＃改ページ］" & vbCrLf & "後" & vbCrLf)
         Assert.StartsWith("後", ao.Pages(ao.Pages.Count - 1).GetText(False))
         Assert.Contains("前", ao.Pages(ao.Pages.Count - 2).GetText(False))
+    End Sub
+
+    <Fact>
+    Public Sub HorizontalSynopsisKeepsItsText()
+        Dim ao As CAozora = Layout("題名" & vbCrLf & "著者名" & vbCrLf & vbCrLf & "本文。" & vbCrLf, False)
+        ao.SetSummary("猫が旅に出る話。", "http://example.com/n1/")
+        Assert.Contains("猫が旅に出る話。", String.Concat(ao.Pages.Select(Function(p) p.GetText(False))))
+    End Sub
+
+    <Fact>
+    Public Sub BrokenCharacterReferencesStayAsText()
+        Dim t = Threading.Tasks.Task.Run(Function() CAozora.HtmlEscape("&#zz;&#x41;&#;&#66"))
+        Assert.True(t.Wait(10000))
+        Assert.Equal("&#zz;A&#;&#66", t.Result)
     End Sub
 
     <Fact>
