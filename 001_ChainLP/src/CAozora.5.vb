@@ -60,7 +60,7 @@ Partial Public Class CAozora
         If Mid(t, 1, 1) = """" Then
             t = Mid(t, 2)
         End If
-        If Mid(t, t.Length, 1) = """" Then
+        If t.Length > 0 AndAlso Mid(t, t.Length, 1) = """" Then
             t = Mid(t, 1, t.Length - 1)
         End If
         ' One double quote is stripped from each end, and slashes become backslashes.
@@ -501,16 +501,17 @@ Partial Public Class CAozora
                 Else
                     If tmpx <= rightLimit - Parent.TextFont(Parent.TextSize).Width * 0.5 Then Return False
                 End If
-                Dim f As System.Drawing.StringFormat = New StringFormat(StringFormatFlags.DirectionVertical)
-                If bTategaki Then
-                    Dim tmp = GetMojiRectangle(s, f, Parent.TextSize)
-                    tmpy = cur.Y + tmp.Y + tmp.Height
-                    If tmpy < bottomLimit Then Return False
-                Else
-                    Dim tmp = GetMojiRectangle(s, f, Parent.TextSize)
-                    tmpx = cur.X + tmp.X + tmp.Width
-                    If tmpx < rightLimit Then Return False
-                End If
+                Using f As System.Drawing.StringFormat = New StringFormat(StringFormatFlags.DirectionVertical)
+                    If bTategaki Then
+                        Dim tmp = GetMojiRectangle(s, f, Parent.TextSize)
+                        tmpy = cur.Y + tmp.Y + tmp.Height
+                        If tmpy < bottomLimit Then Return False
+                    Else
+                        Dim tmp = GetMojiRectangle(s, f, Parent.TextSize)
+                        tmpx = cur.X + tmp.X + tmp.Width
+                        If tmpx < rightLimit Then Return False
+                    End If
+                End Using
             End If
             If bTategaki Then
                 If tmpy > bottomLimit - Parent.yohakuD - Parent.TextFont(Parent.TextSize).Height * 0.5 Then
