@@ -63,6 +63,7 @@ Partial Public Class CAozora
                 '先頭の文字（空白は除く）であれば対象からはずす
                 If (bIsLineTop0 = True OrElse MojiP Is Nothing OrElse MojiP.bZen OrElse MojiP.bNull OrElse MojiP.bTate = False) And _
                    (Not (MojiP1 Is Nothing) AndAlso Not MojiP1.bZen AndAlso Not MojiP1.bNull AndAlso MojiP1.bTate) And _
+                   bIsLineTop1 = False And _
                    (Not (Moji0 Is Nothing) AndAlso Not Moji0.bZen AndAlso Not Moji0.bNull AndAlso Moji0.bTate) And _
                    (bIsLineTop = True OrElse Moji1 Is Nothing OrElse Moji1.bZen OrElse Moji1.bNull OrElse Moji1.bTate = False) Then
 
@@ -118,6 +119,7 @@ ContinueChk0:
                     len = 1
                     Return bmp
                 End If
+                If Not bmp Is Nothing Then bmp.Dispose()
                 Return Nothing
             Else
                 If ArcMode = Arc.eArcMode.File Then
@@ -144,9 +146,21 @@ ContinueChk0:
                         Return Nothing
                     End Try
 
-                    bmp = Image.FromStream(fs)
-                    fs.Close()
-                    fs.Dispose()
+                    Try
+                        Using img As Image = Image.FromStream(fs)
+                            bmp = New Bitmap(img)
+                        End Using
+                    Catch ex As Exception
+                        If Global.ChainLP.g.EN Then
+                            System.Console.WriteLine("Figure-file read error=" & sPictureFile)
+                        Else
+                            System.Console.WriteLine("画像読み込みエラー=" & sPictureFile)
+                        End If
+                        bmp = Nothing
+                    Finally
+                        fs.Close()
+                        fs.Dispose()
+                    End Try
                 Else
                     Dim fMem() As Byte = Nothing
                     fMem = Arc.GetArchiveMem(ArcMode, hWnd, OpenPath, "", sPictureFile, len, bZipKakko)
@@ -169,7 +183,9 @@ ContinueChk0:
                     Else
                         Dim ms As New MemoryStream(fMem)
                         Try
-                            bmp = Image.FromStream(ms)
+                            Using img As Image = Image.FromStream(ms)
+                                bmp = New Bitmap(img)
+                            End Using
                         Catch ex As Exception
                             If Global.ChainLP.g.EN Then
                                 System.Console.WriteLine("Figure-file read error=" & sPictureFile)
