@@ -199,7 +199,7 @@ Partial Public Class CAozora
     Public Sub InitMojiFont()
         '本文のフォント作成
         For i As Integer = 0 To 9
-            Dim fs As FontStyle
+            Dim fs As FontStyle = FontStyle.Regular
             Try
                 If bMojiBold Then
                     TextFont(i).Font = New Font(MojiFontName, MojiFontSize + i * MojiZoom, FontStyle.Bold)
@@ -221,8 +221,7 @@ Partial Public Class CAozora
             If bBoldFont Then
                 Try
                     If BoldFontBold Then
-                        ' Only Bold is ever OR'ed into fs, so keeping its value from one size to
-                        ' the next gives the same style for every size.
+                        ' fs starts as Regular for each size, and only Bold is ever OR'ed into it.
                         fs = fs Or FontStyle.Bold
                     End If
                     BoldFont(i).Font = New Font(BoldFontName, MojiFontSize + i * MojiZoom, fs)
@@ -242,7 +241,7 @@ Partial Public Class CAozora
                 BoldFont(i).Font = New Font(TextFont(i).Font.Name, TextFont(i).Font.Size, style, TextFont(i).Font.Unit, TextFont(i).Font.GdiCharSet)
             End If
 
-            Dim fs2 As FontStyle
+            Dim fs2 As FontStyle = FontStyle.Regular
             Try
                 If GothicFontBold Then
                     fs2 = fs2 Or FontStyle.Bold
@@ -294,10 +293,11 @@ Partial Public Class CAozora
         Dim bytArray As Byte() = Nothing
         If newArcMode = Arc.eArcMode.File Then
             Try
-                Dim stm As New System.IO.FileStream(OpenPath, IO.FileMode.Open, IO.FileAccess.Read)
-                ReDim bytArray(CInt(stm.Length - 1))
-                stm.Read(bytArray, 0, bytArray.Length)
-                stm.Close()
+                Using stm As New System.IO.FileStream(OpenPath, IO.FileMode.Open, IO.FileAccess.Read)
+                    ReDim bytArray(CInt(stm.Length - 1))
+                    stm.Read(bytArray, 0, bytArray.Length)
+                    stm.Close()
+                End Using
             Catch ex As Exception
                 Return False
             End Try
