@@ -46,6 +46,7 @@ Public Class CMeCab
             ' Any failure creating the tagger, including the library missing from its fixed path,
             ' returns an empty string.
             hNew = mecab_new2("")
+            If hNew = IntPtr.Zero Then Return ""
         Catch ex1 As Exception
             Return ""
         End Try
