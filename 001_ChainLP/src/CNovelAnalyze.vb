@@ -1526,7 +1526,7 @@ Partial Public Class CNovelAnalyze
     ''' </summary>
     Public Function GetMaxRect(ByVal rSrcRect As System.Drawing.Rectangle) As System.Drawing.Rectangle
         Dim LeftLimit As Integer = rSrcRect.Left 'X
-        Dim RightLimit As Integer = rSrcRect.Right 'X
+        Dim RightLimit As Integer = rSrcRect.Right - 1 'X
         Dim TopLimit As Integer = rSrcRect.Top 'Y
         Dim BottomLimit As Integer = rSrcRect.Bottom - 1 'Y
         Dim mXi As Integer
@@ -1643,6 +1643,7 @@ Partial Public Class CNovelAnalyze
                         If (adps >= 0) And (addb >= 0) And adps <= sUpper And addb <= dUpper Then
                             BitImage(addb) = src.BitImage(adps)
                             addb += 1
+                            adps += 1
                         End If
                     Next
                 End If
@@ -1902,7 +1903,7 @@ Partial Public Class CNovelAnalyze
         For Ix = 0 To 255
             ' Below Half, Min maps to 0 and Half to about 127. Example: with Min 20 and Half 120,
             ' mn = 1.27 and 70 maps to 63.5, which is stored as 64.
-            mVel = IIf(Ix < Half, (Ix - Min) * mn, (Ix - Half - Min + 1) * mx + 128)
+            mVel = IIf(Ix < Half, (Ix - Min) * mn, (Ix - Half + 1) * mx + 128)
             If mVel < 0 Then
                 mVel = 0
             End If
@@ -2087,7 +2088,7 @@ Partial Public Class CNovelAnalyze
         Dim __TARGET As Action(Of Integer) = Sub(iY As Integer)
                                                  For mIx As Integer = 0 To Width - 1
                                                      If BW(mIx + iY * Width) = True Then
-                                                         HLiner(mIx) += 1
+                                                         System.Threading.Interlocked.Increment(HLiner(mIx))
                                                          VLiner(iY) += 1
                                                      End If
                                                  Next
@@ -2130,7 +2131,7 @@ Partial Public Class CNovelAnalyze
                                                              BW(iX + iY * Width) = False
                                                          Else
                                                              BW(iX + iY * Width) = True
-                                                             HLiner(iX) += 1
+                                                             System.Threading.Interlocked.Increment(HLiner(iX))
                                                              VLiner(iY) += 1
                                                              Pex += 1
                                                          End If
@@ -2149,7 +2150,7 @@ Partial Public Class CNovelAnalyze
                                                          Dim mAdp As Integer = MyStride * iY + iX * MyBitWide + ch
                                                          If BitImage(mAdp) <= BWLevelUP And BitImage(mAdp) >= BWLevelDown Then
                                                              BW(iX + iY * Width) = True
-                                                             HLiner(iX) += 1
+                                                             System.Threading.Interlocked.Increment(HLiner(iX))
                                                              VLiner(iY) += 1
                                                              Pex += 1
                                                          Else
@@ -2182,7 +2183,7 @@ Partial Public Class CNovelAnalyze
                                                              BitImage(mAdp + I) = 255
                                                          End If
                                                      Next
-                                                     BitImage(mAdp + 3) = 255
+                                                     If MyBitWide > 3 Then BitImage(mAdp + 3) = 255
                                                  Next
                                              End Sub
         If g.bIsMultiCore Then
