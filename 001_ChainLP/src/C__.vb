@@ -18,31 +18,34 @@ Public Class CAccent
         Finally
         End Try
 
-        While fs.EndOfStream = False
-            Dim str As String
-            Dim K, gw As String
+        Try
+            While fs.EndOfStream = False
+                Dim str As String
+                Dim K, gw As String
 
-            str = fs.ReadLine()
-            ' Column 2 is the notation key and column 1 its replacement. The key length picks the
-            ' table, and the first duplicate key wins.
-            If str.Contains(vbTab) = False Then Continue While
-            Dim sp() As String = str.Split(CChar(vbTab))
-            K = sp(2)
-            gw = sp(1)
-            If K.Length = 3 Then
-                If Table3.ContainsKey(K) = False Then
-                    Table3.Add(K, gw)
+                str = fs.ReadLine()
+                ' Column 2 is the notation key and column 1 its replacement. The key length picks the
+                ' table, and the first duplicate key wins.
+                If str.Contains(vbTab) = False Then Continue While
+                Dim sp() As String = str.Split(CChar(vbTab))
+                If sp.Length < 3 Then Continue While
+                K = sp(2)
+                gw = sp(1)
+                If K.Length = 3 Then
+                    If Table3.ContainsKey(K) = False Then
+                        Table3.Add(K, gw)
+                    End If
+                Else
+                    If Table2.ContainsKey(K) = False Then
+                        Table2.Add(K, gw)
+                    End If
                 End If
-            Else
-                If Table2.ContainsKey(K) = False Then
-                    Table2.Add(K, gw)
-                End If
-            End If
 
-        End While
-
-        fs.Close()
-        fs.Dispose()
+            End While
+        Finally
+            fs.Close()
+            fs.Dispose()
+        End Try
 
         Return True
     End Function

@@ -41,4 +41,13 @@ Public Class TextRulesTests
     Public Sub SplitEXKeepsQuotedSeparators()
         Assert.Equal({"Title", "a,b"}, SplitEX("Title,""a,b""", ","c))
     End Sub
+
+    <Fact>
+    Public Sub AccentTableSkipsLinesWithoutAKey()
+        Dim f As String = Path.Combine(MakeFolder({}), "accent.txt")
+        File.WriteAllLines(f, {"x" & vbTab & "à", "1" & vbTab & "à" & vbTab & "a`"})
+        Dim t As New CAccent
+        Assert.True(t.LoadINI(f))
+        Assert.Equal("à", t.ChangeText("〔a`〕"))
+    End Sub
 End Class
