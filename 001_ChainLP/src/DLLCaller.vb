@@ -45,11 +45,11 @@ Public Class Unzip
 	''' of that array. dwSize must not exceed the array's length.
 	''' </summary>
 	<DllImport("UNZIP32.DLL", CharSet:=CharSet.Ansi)> _
-	Public Shared Function UnZipExtractMem(ByVal hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, ByVal dwSize As UInt32, ByVal lpTime As UInt32, ByVal lpwAttr As UInt16, ByVal lpdwWriteSize As UInt32) As Integer
+	Public Shared Function UnZipExtractMem(ByVal hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, ByVal dwSize As UInt32, ByRef lpTime As UInt32, ByRef lpwAttr As UInt16, ByRef lpdwWriteSize As UInt32) As Integer
 	End Function
 
-	<DllImport("UNZIP32.DLL", CharSet:=CharSet.Ansi)> _
-	Public Shared Function UnzipCompressMem(ByVal hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, ByVal dwSize As UInt32, ByVal lpTime As UInt32, ByVal lpwAttr As UInt16, ByVal lpdwWriteSize As UInt32) As Integer
+	<DllImport("UNZIP32.DLL", EntryPoint:="UnZipCompressMem", CharSet:=CharSet.Ansi)> _
+	Public Shared Function UnzipCompressMem(ByVal hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, ByVal dwSize As UInt32, ByRef lpTime As UInt32, ByRef lpwAttr As UInt16, ByRef lpdwWriteSize As UInt32) As Integer
 	End Function
 End Class
 
@@ -85,11 +85,11 @@ Public Class SevenZip
 	End Function
 
 	<DllImport("7-ZIP32.DLL", CharSet:=CharSet.Ansi)> _
-	Public Shared Function SevenZipExtractMem(ByVal hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, ByVal dwSize As UInt32, ByVal lpTime As UInt32, ByVal lpwAttr As UInt16, ByVal lpdwWriteSize As UInt32) As Integer
+	Public Shared Function SevenZipExtractMem(ByVal hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, ByVal dwSize As UInt32, ByRef lpTime As UInt32, ByRef lpwAttr As UInt16, ByRef lpdwWriteSize As UInt32) As Integer
 	End Function
 
 	<DllImport("7-ZIP32.DLL", CharSet:=CharSet.Ansi)> _
-	Public Shared Function SevenZipCompressMem(ByVal hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, ByVal dwSize As UInt32, ByVal lpTime As UInt32, ByVal lpwAttr As UInt16, ByVal lpdwWriteSize As UInt32) As Integer
+	Public Shared Function SevenZipCompressMem(ByVal hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, ByVal dwSize As UInt32, ByRef lpTime As UInt32, ByRef lpwAttr As UInt16, ByRef lpdwWriteSize As UInt32) As Integer
 	End Function
 End Class
 
@@ -123,11 +123,11 @@ Public Class Unlha
 	End Function
 
 	<DllImport("UNLHA32.DLL", CharSet:=CharSet.Ansi)> _
-	Public Shared Function UnlhaExtractMem(ByVal hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, ByVal dwSize As UInt32, ByVal lpTime As UInt32, ByVal lpwAttr As UInt16, ByVal lpdwWriteSize As UInt32) As Integer
+	Public Shared Function UnlhaExtractMem(ByVal hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, ByVal dwSize As UInt32, ByRef lpTime As UInt32, ByRef lpwAttr As UInt16, ByRef lpdwWriteSize As UInt32) As Integer
 	End Function
 
 	<DllImport("UNLHA32.DLL", CharSet:=CharSet.Ansi)> _
-	Public Shared Function UnlhaCompressMem(ByVal hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, ByVal dwSize As UInt32, ByVal lpTime As UInt32, ByVal lpwAttr As UInt16, ByVal lpdwWriteSize As UInt32) As Integer
+	Public Shared Function UnlhaCompressMem(ByVal hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, ByVal dwSize As UInt32, ByRef lpTime As UInt32, ByRef lpwAttr As UInt16, ByRef lpdwWriteSize As UInt32) As Integer
 	End Function
 End Class
 

@@ -176,7 +176,7 @@ static int close_list(int h)
 }
 
 /* ExtractMem: `-n "<arc>" "<path/file>"` (lha), `--i "<arc>" "<path/file>"` (zip) */
-static int extract_mem(const char *cmd, unsigned char *buf, uint32_t size)
+static int extract_mem(const char *cmd, unsigned char *buf, uint32_t size, uint32_t *written)
 {
 	Cmd c;
 	int rc = 1;
@@ -190,6 +190,7 @@ static int extract_mem(const char *cmd, unsigned char *buf, uint32_t size)
 				uint32_t got = 0;
 				while (got < size && (k = archive_read_data(a, buf + got, size - got)) > 0) got += k;
 				rc = k < 0;
+				if (written) *written = got;
 				break;
 			}
 		archive_read_free(a);
@@ -418,8 +419,8 @@ void *P##OpenArchive(void *w, const char *f, uint32_t m) \
 int P##CloseArchive(int h) { return close_list(h); } \
 int P##FindFirst(int h, const char *wild, INDIVIDUALINFO *x) { return find(h, x, 1); } \
 int P##FindNext(int h, INDIVIDUALINFO *x) { return find(h, x, 0); } \
-int P##ExtractMem(void *w, const char *cmd, unsigned char *b, uint32_t sz, uint32_t t, uint16_t at, uint32_t ws) \
-	LOCALE(extract_mem(cmd, b, sz))
+int P##ExtractMem(void *w, const char *cmd, unsigned char *b, uint32_t sz, uint32_t *t, uint16_t *at, uint32_t *ws) \
+	LOCALE(extract_mem(cmd, b, sz, ws))
 
 FAMILY(Unlha)
 FAMILY(UnZip)
@@ -431,5 +432,5 @@ int UnZip(void *w, const char *cmd, char *out, int n) LOCALE(command(cmd, 0))
 int Unrar(void *w, const char *cmd, char *out, int n) LOCALE(command(cmd, 0))
 int SevenZip(void *w, const char *cmd, char *out, int n) LOCALE(command(cmd, 1))
 int Zip(void *w, const char *cmd, char *out, int n) LOCALE(command(cmd, 2))
-int UnlhaCompressMem(void *w, const char *cmd, unsigned char *b, uint32_t sz, uint32_t t, uint16_t at, uint32_t ws)
+int UnlhaCompressMem(void *w, const char *cmd, unsigned char *b, uint32_t sz, uint32_t *t, uint16_t *at, uint32_t *ws)
 	LOCALE(lzh_mem(cmd, b, sz))
