@@ -165,6 +165,7 @@ Public Class CDocInfo
                     ' This is the byte count Save wrote. A count of 0 means there is no image.
                     Dim lLen As Integer = wBuff(1)
                     Dim bmp As Bitmap = Nothing
+                    Dim GraphicsMemoryStream As System.IO.MemoryStream = Nothing
                     If lLen > 0 Then
                         Dim data(lLen - 1) As Byte
                         Dim idx As Integer = 0
@@ -182,9 +183,8 @@ Public Class CDocInfo
                         ' If the stream ends early, the unfilled bytes stay zero. A decode failure
                         ' leaves ThumImage as Nothing.
                         Try
-                            Dim GraphicsMemoryStream As New System.IO.MemoryStream(data)
+                            GraphicsMemoryStream = New System.IO.MemoryStream(data)
                             bmp = System.Drawing.Image.FromStream(GraphicsMemoryStream)
-                            GraphicsMemoryStream.Dispose()
                         Catch ex As Exception
                             bmp = Nothing
                         End Try
@@ -198,7 +198,9 @@ Public Class CDocInfo
                         Dim g As Graphics = Graphics.FromImage(Thum.ThumImage)
                         g.DrawImage(bmp, 0, 0)
                         g.Dispose()
+                        bmp.Dispose()
                     End If
+                    If GraphicsMemoryStream IsNot Nothing Then GraphicsMemoryStream.Dispose()
             End Select
         Loop
     End Sub
