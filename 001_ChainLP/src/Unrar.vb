@@ -44,13 +44,13 @@ Public Class Unrar
     ''' written into it.
     ''' </summary>
     <DllImport("UNRAR32.DLL", CharSet:=CharSet.Ansi)> _
-    Public Shared Function UnrarExtractMem(hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, lpTime As UInteger, lpwAttr As UShort, _
-                                            lpdwWriteSize As UInteger) As Integer
+    Public Shared Function UnrarExtractMem(hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, ByRef lpTime As UInteger, ByRef lpwAttr As UShort, _
+                                            ByRef lpdwWriteSize As UInteger) As Integer
 
     End Function
     <DllImport("UNRAR32.DLL", CharSet:=CharSet.Ansi)> _
-    Public Shared Function UnrarCompressMem(hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, lpTime As UInteger, lpwAttr As UShort, _
-                                            lpdwWriteSize As UInteger) As Integer
+    Public Shared Function UnrarCompressMem(hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, ByRef lpTime As UInteger, ByRef lpwAttr As UShort, _
+                                            ByRef lpdwWriteSize As UInteger) As Integer
 
     End Function
 
