@@ -10,7 +10,7 @@ Public Class Win32
     ''' Strings are marshaled as ANSI, so characters outside the system code page are lost.
     ''' </summary>
     <DllImport("shlwapi.dll", EntryPoint:="SHMessageBoxCheckA", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)>
-    Public Shared Function SHMessageBoxCheck(hwnd As IntPtr, <MarshalAs(UnmanagedType.LPStr)> pszText As String, <MarshalAs(UnmanagedType.LPStr)> pszTitle As String, uType As UInteger, iDefault As Integer, <MarshalAs(UnmanagedType.LPStr)> pszRegVal As String) As Long
+    Public Shared Function SHMessageBoxCheck(hwnd As IntPtr, <MarshalAs(UnmanagedType.LPStr)> pszText As String, <MarshalAs(UnmanagedType.LPStr)> pszTitle As String, uType As UInteger, iDefault As Integer, <MarshalAs(UnmanagedType.LPStr)> pszRegVal As String) As Integer
     End Function
 
     ''' <summary>
@@ -18,7 +18,7 @@ Public Class Win32
     ''' SHMessageBoxCheck above.
     ''' </summary>
     <DllImport("shlwapi.dll", EntryPoint:="#185", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)>
-    Public Shared Function SHMessageBoxCheck2000(hwnd As IntPtr, <MarshalAs(UnmanagedType.LPStr)> pszText As String, <MarshalAs(UnmanagedType.LPStr)> pszTitle As String, uType As UInteger, iDefault As Integer, <MarshalAs(UnmanagedType.LPStr)> pszRegVal As String) As Long
+    Public Shared Function SHMessageBoxCheck2000(hwnd As IntPtr, <MarshalAs(UnmanagedType.LPStr)> pszText As String, <MarshalAs(UnmanagedType.LPStr)> pszTitle As String, uType As UInteger, iDefault As Integer, <MarshalAs(UnmanagedType.LPStr)> pszRegVal As String) As Integer
     End Function
 
     <DllImport("kernel32.dll")> Public Shared Function AttachConsole(dwProcessId As UInteger) As Boolean
