@@ -620,14 +620,14 @@ Public Class frmAozoraBatch
             PsInfo.Arguments = Bat
             p = System.Diagnostics.Process.Start(PsInfo)
 
-            ' Each pass drops the top display row. SelectList is cleared after the loop, so both
-            ' lists end up empty together.
+            ' Each pass drops the top display row. After the loop SelectList drops the same number
+            ' of entries from its top, so both lists stay in step.
             Me.lstSelect.Items.RemoveAt(0)
 
             ' Lets the list repaint while processes are being started.
             Application.DoEvents()
         Next
-        Me.SelectList.Clear()
+        Me.SelectList.RemoveRange(0, Me.SelectList.Count - Me.lstSelect.Items.Count)
 
         Cursor.Current = Cursors.Default
 
@@ -1035,11 +1035,12 @@ Public Class frmAozoraBatch
                     Exit Sub
                 End If
             Case ".htm", ".html"
+                Me.AozoraCard.Clear()
                 Me.AozoraCard.Title = RubyZip
                 Me.AozoraCard.Author = ""
 
             Case Else
-                If Not RubyZip.Contains("http://") Then
+                If Not (RubyZip.Contains("http://") Or RubyZip.Contains("https://")) Then
                     Exit Sub
                 End If
                 Dim Temp As String = Path.GetTempFileName
@@ -1077,6 +1078,7 @@ Public Class frmAozoraBatch
                     Kill(Temp)
 
                 Else
+                    Kill(Temp)
                     Exit Sub
                 End If
 
