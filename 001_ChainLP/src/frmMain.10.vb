@@ -234,7 +234,7 @@ Partial Public Class frmMain
 
             End Try
 
-            If cmbSelNum.Items.Count > 1 Then cmbSelNum.SelectedIndex = cmbSelNum.Items.Count - 1
+            If RowIndex > 0 AndAlso cmbSelNum.Items.Count > 1 Then cmbSelNum.SelectedIndex = cmbSelNum.Items.Count - 1
 
             pnlPreview.ResumeLayout(True)
             pnlPreviewInner.ResumeLayout(True)
