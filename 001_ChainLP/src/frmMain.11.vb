@@ -19,15 +19,15 @@ Partial Public Class frmMain
 		With DOC_DocInfo
 			If .Thum.ThumImage Is Nothing Then Return
 
-			' Uses the smaller of the two ratios to keep the aspect. Example: clip 200x300, image
+			' Uses the smaller of the two ratios to keep the aspect. Example: panel 200x300, image
 			' 400x400 gives 0.5, so 200x200 is drawn at (0, 50).
-			sW = e.ClipRectangle.Width / .Thum.ThumImage.Width
-			sH = e.ClipRectangle.Height / .Thum.ThumImage.Height
+			sW = pnlThumb.ClientRectangle.Width / .Thum.ThumImage.Width
+			sH = pnlThumb.ClientRectangle.Height / .Thum.ThumImage.Height
 			If sW > sH Then sW = sH
 			nW = CInt(.Thum.ThumImage.Width * sW)
 			nH = CInt(.Thum.ThumImage.Height * sW)
 			e.Graphics.DrawImage(.Thum.ThumImage, _
-				New Rectangle(CInt((e.ClipRectangle.Width - nW) / 2), CInt((e.ClipRectangle.Height - nH) / 2), nW, nH), _
+				New Rectangle(CInt((pnlThumb.ClientRectangle.Width - nW) / 2), CInt((pnlThumb.ClientRectangle.Height - nH) / 2), nW, nH), _
 				New Rectangle(0, 0, .Thum.ThumImage.Width, .Thum.ThumImage.Height), _
 				GraphicsUnit.Pixel)
 		End With
@@ -208,7 +208,13 @@ Partial Public Class frmMain
 
 		dlg.Filter = "プロジェクト|*.clp"
 		If dlg.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
-			SaveProject(dlg.FileName)
+			If SaveProject(dlg.FileName) = False Then
+				If EN = True Then
+					MsgBox("Failed to save the project file.", MsgBoxStyle.Exclamation)
+				Else
+					MsgBox("プロジェクトファイルの保存に失敗しました。", MsgBoxStyle.Exclamation)
+				End If
+			End If
 		End If
 		dlg.Dispose()
 	End Sub
@@ -376,78 +382,80 @@ Partial Public Class frmMain
 
 		'設定中にRowSelectionされないように
 		bBusy = True
+		Try
 
-		LoadINI(fn)
+			LoadINI(fn)
 
-		' Runs after LoadINI so the controls reflect the loaded settings before the page table is
-		' built.
-		InitSetting()
-		SetParamater()
+			' Runs after LoadINI so the controls reflect the loaded settings before the page table is
+			' built.
+			InitSetting()
+			SetParamater()
 
-		'ソートモードの初期化
-		InitSortMode()
+			'ソートモードの初期化
+			InitSortMode()
 
-		LoadTable(fn)
-		LoadFutter(fn)
+			LoadTable(fn)
+			LoadFutter(fn)
 
-		ToolTip1.SetToolTip(pnlDir, pnlDir.Tag)
-		pnlDir.Invalidate()
+			ToolTip1.SetToolTip(pnlDir, pnlDir.Tag)
+			pnlDir.Invalidate()
 
-		'テキスト変換
-		If bIsAozoraText = True Then
-			' For read roles 1, 2, 4 and 5 the page width and height are swapped before
-			' conversion; every other role passes them straight through.
-			Select Case _cmdReadRole_SelectedIndex
-				Case 1, 2, 4, 5
-					Aozora.PageWidth = Convert.ToInt32(numHeight.Value)
-					Aozora.PageHeight = Convert.ToInt32(numWidth.Value)
-				Case Else
-					Aozora.PageWidth = Convert.ToInt32(numWidth.Value)
-					Aozora.PageHeight = Convert.ToInt32(numHeight.Value)
-			End Select
-			Console.WriteLine("テキスト変換を行います。")
+			'テキスト変換
+			If bIsAozoraText = True Then
+				' For read roles 1, 2, 4 and 5 the page width and height are swapped before
+				' conversion; every other role passes them straight through.
+				Select Case _cmdReadRole_SelectedIndex
+					Case 1, 2, 4, 5
+						Aozora.PageWidth = Convert.ToInt32(numHeight.Value)
+						Aozora.PageHeight = Convert.ToInt32(numWidth.Value)
+					Case Else
+						Aozora.PageWidth = Convert.ToInt32(numWidth.Value)
+						Aozora.PageHeight = Convert.ToInt32(numHeight.Value)
+				End Select
+				Console.WriteLine("テキスト変換を行います。")
 
-			' Text mode is handed to Text2Page as File mode, but ReadText below still gets
-			' FileMode unchanged. The source is the temporary download when bHttpTemp is set,
-			' otherwise the path held in pnlDir.Tag.
-			Dim eMode As Arc.eArcMode = FileMode : If FileMode = eFileMode.Text Then eMode = Arc.eArcMode.File
-			Aozora.Text2Page(Me, Nothing, eMode, IIf(bHttpTemp = True, HttpTempFile, pnlDir.Tag), _
-			m_SelArcFileName, m_SelArcOriginalSize, GaijiTable, AccentTable, bZipKakko, _
-				ToolStripProgressBar1)
+				' Text mode is handed to Text2Page as File mode, but ReadText below still gets
+				' FileMode unchanged. The source is the temporary download when bHttpTemp is set,
+				' otherwise the path held in pnlDir.Tag.
+				Dim eMode As Arc.eArcMode = FileMode : If FileMode = eFileMode.Text Then eMode = Arc.eArcMode.File
+				Aozora.Text2Page(Me, Nothing, eMode, IIf(bHttpTemp = True, HttpTempFile, pnlDir.Tag), _
+				m_SelArcFileName, m_SelArcOriginalSize, GaijiTable, AccentTable, bZipKakko, _
+					ToolStripProgressBar1)
 
-			If TextAozora Is Nothing Then
-				TextAozora = New CTextAozora(GaijiTable, AccentTable)
+				If TextAozora Is Nothing Then
+					TextAozora = New CTextAozora(GaijiTable, AccentTable)
+				End If
+				If TextAozora.ReadText(Me, Nothing, FileMode, IIf(bHttpTemp = True, HttpTempFile, pnlDir.Tag), _
+				m_SelArcFileName, m_SelArcOriginalSize, ToolStripProgressBar1, False, Nothing) = True Then
+
+					TextAozora.ViewAozora(txtAozora, TextAozora_PreviewLine)
+				Else
+					txtAozora.Text = ""
+				End If
+				Console.WriteLine("テキスト変換が終了しました。")
 			End If
-			If TextAozora.ReadText(Me, Nothing, FileMode, IIf(bHttpTemp = True, HttpTempFile, pnlDir.Tag), _
-			m_SelArcFileName, m_SelArcOriginalSize, ToolStripProgressBar1, False, Nothing) = True Then
 
-				TextAozora.ViewAozora(txtAozora, TextAozora_PreviewLine)
-			Else
-				txtAozora.Text = ""
-			End If
-			Console.WriteLine("テキスト変換が終了しました。")
-		End If
+			'文書情報
+			DOC_DocInfo.Load(fn)
+			With DOC_DocInfo
+				txtTitle.Text = .Title
+				txtTitleReading.Text = .TitleReading
+				txtAuthor.Text = .Author
+				txtAuthorReading.Text = .AuthorReading
+			End With
 
-		'文書情報
-		DOC_DocInfo.Load(fn)
-		With DOC_DocInfo
-			txtTitle.Text = .Title
-			txtTitleReading.Text = .TitleReading
-			txtAuthor.Text = .Author
-			txtAuthorReading.Text = .AuthorReading
-		End With
+			' The thumbnail panel is shown only when the loaded document info carries an image.
+			pnlThumb.Visible = Not (DOC_DocInfo.Thum.ThumImage Is Nothing)
+			pnlThumb.Invalidate()
 
-		' The thumbnail panel is shown only when the loaded document info carries an image.
-		pnlThumb.Visible = Not (DOC_DocInfo.Thum.ThumImage Is Nothing)
-		pnlThumb.Invalidate()
+			'ボタン設定
+			InitButton()
 
-		'ボタン設定
-		InitButton()
-
-		'設定完了
-		bBusy = False
-
-		Return True
+			Return True
+		Finally
+			'設定完了
+			bBusy = False
+		End Try
 	End Function
 
 #Region "Headder"
