@@ -1110,6 +1110,7 @@ Partial Public Class frmMain
         ' Cleared first so a cover from an earlier load does not survive when the file is now
         ' missing or unreadable. A file that exists but fails to load leaves the cover empty, with
         ' no error raised.
+        If m_TopPrint IsNot Nothing Then m_TopPrint.Dispose()
         m_TopPrint = Nothing
         If System.IO.File.Exists(YenMark(GetAppPath) & COVER_PIC) Then
             Try
@@ -1122,6 +1123,7 @@ Partial Public Class frmMain
         End If
         ' Same rules as the cover image: cleared first, loaded only if the file exists, and left
         ' empty if loading fails.
+        If m_BackPrint IsNot Nothing Then m_BackPrint.Dispose()
         m_BackPrint = Nothing
         If System.IO.File.Exists(YenMark(GetAppPath) & BACK_PIC) Then
             Try
