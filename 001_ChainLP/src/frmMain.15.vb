@@ -71,7 +71,7 @@ Partial Public Class frmMain
                            Dim BackSide As Boolean
                            Dim grid As DataGridView
 
-                           ' Everything in this body holds gd's lock, so the Parallel.For workers
+                           ' Everything in this body holds gd's lock, so the calls below
                            ' run it one at a time; the grid rows and ReadImage are only touched
                            ' while the lock is held.
                            SyncLock gd
@@ -142,15 +142,11 @@ Partial Public Class frmMain
                            End SyncLock
                        End Sub
 
-            ' With one worker per index the batch runs through Parallel.For; otherwise the same
-            ' indices run in order on this thread.
-            If bIsMultiCore = True And iCount > 1 Then
-                Parallel.For(0, iCount, act1)
-            Else
-                For i2 As Integer = 0 To iCount - 1
-                    act1(i2)
-                Next
-            End If
+            ' Each index touches the grid and its controls, so the batch runs in order on this
+            ' thread whether or not multi-core is on.
+            For i2 As Integer = 0 To iCount - 1
+                act1(i2)
+            Next
 
             If bStop Or bIsFigCompulsion Then
                 Continue For
@@ -239,7 +235,7 @@ Partial Public Class frmMain
         fmSetting = New frmSetting
 
         Dim regPath As String
-        Dim yourRegKey As Microsoft.Win32.RegistryKey
+        Dim yourRegKey As Microsoft.Win32.RegistryKey = Nothing
         ' The settings are applied again only when the dialog returns True.
         If fmSetting.ShowDlg(Me) = True Then
 
@@ -255,6 +251,8 @@ Partial Public Class frmMain
                 yourRegKey.DeleteValue(regPath)
 
             Catch ex As Exception
+            Finally
+                If yourRegKey IsNot Nothing Then yourRegKey.Close()
             End Try
 
             ' Same reset for the PDF JPEG message.
@@ -264,6 +262,8 @@ Partial Public Class frmMain
                 yourRegKey.SetValue(regPath, "0")
                 yourRegKey.DeleteValue(regPath)
             Catch ex As Exception
+            Finally
+                If yourRegKey IsNot Nothing Then yourRegKey.Close()
             End Try
 
         End If
@@ -647,6 +647,7 @@ Partial Public Class frmMain
             SetHist(Org.Black, Org.Gray, Org.White)
         End If
         fm.Dispose()
+        If Pic IsNot Nothing Then Pic.Dispose()
 
     End Sub
 
@@ -677,7 +678,7 @@ Partial Public Class frmMain
         FileOpen.RestoreDirectory = True
         FileOpen.Filter = "外字注記辞書(*.txt)|*.txt"
         FileOpen.InitialDirectory = GetAppPath()
-        FileOpen.FileName = "gaiji_chuki.txt"
+        FileOpen.FileName = Path.Combine(GetAppPath(), "gaiji_chuki.txt")
 
         Try
             FileOpen.InitialDirectory = Path.GetDirectoryName(FileOpen.FileName)
