@@ -18,13 +18,13 @@ Partial Public Class frmMain
 
                 Dim strText As String = CStr(pnlDir.Tag)
                 Dim szText As SizeF = e.Graphics.MeasureString(strText, Me.Font)
-                ' Centers the text vertically. For example, a clip height of 24 and a text height
+                ' Centers the text vertically. For example, a panel height of 24 and a text height
                 ' of 14 give y = 5.
-                Dim y As Int32 = (e.ClipRectangle.Height - szText.Height) / 2
+                Dim y As Int32 = (pnlDir.ClientRectangle.Height - szText.Height) / 2
                 TextRenderer.DrawText(e.Graphics, _
                     strText, _
                     Me.Font, _
-                    New Rectangle(0, y, e.ClipRectangle.Width, e.ClipRectangle.Height - y), _
+                    New Rectangle(0, y, pnlDir.ClientRectangle.Width, pnlDir.ClientRectangle.Height - y), _
                     SystemColors.InfoText, _
                     TextFormatFlags.PathEllipsis)
         End Select
@@ -35,11 +35,11 @@ Partial Public Class frmMain
         Dim strText As String = FixedFolder
 
         Dim szText As SizeF = e.Graphics.MeasureString(strText, Me.Font)
-        Dim y As Int32 = (e.ClipRectangle.Height - szText.Height) / 2
+        Dim y As Int32 = (pnlFixedFolder.ClientRectangle.Height - szText.Height) / 2
         TextRenderer.DrawText(e.Graphics, _
             strText, _
             Me.Font, _
-            New Rectangle(0, y, e.ClipRectangle.Width, e.ClipRectangle.Height - y), _
+            New Rectangle(0, y, pnlFixedFolder.ClientRectangle.Width, pnlFixedFolder.ClientRectangle.Height - y), _
             IIf(bFixedFoolder, SystemColors.InfoText, SystemColors.ControlDark), _
             TextFormatFlags.PathEllipsis)
 
@@ -132,7 +132,7 @@ Partial Public Class frmMain
             fAozoraList = New frmAozoraList
             fAozoraList.Init(Me, AozoraCard)
         End If
-        If fAozoraList.ShowDialog(Me) Then
+        If fAozoraList.ShowDialog(Me) <> DialogResult.Cancel Then
             ' Conversion starts automatically only when bAozoraConv is set and the convert button
             ' is enabled.
             If bAozoraConv And btnConv.Enabled Then
@@ -333,7 +333,11 @@ Partial Public Class frmMain
                 End If
             End If
         Catch ex As Exception
-
+            If bBatch Then
+                Console.WriteLine(ex.Message)
+            Else
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            End If
         End Try
     End Sub
 
@@ -419,8 +423,10 @@ Partial Public Class frmMain
             ' The handler is detached once the dialog closes, so the button does not keep a
             ' reference to this form.
             RemoveHandler tsb.Click, AddressOf mnuFileTextPrint_Click
+            ppvdlg.Dispose()
+            documentToPrint.Dispose()
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
 
     End Sub
@@ -485,7 +491,7 @@ ByVal e As PrintPageEventArgs)
         Dim f As Single = System.Math.Min(rateWidth, rateHeight)
 
         matx.Translate((cw - Aozora.PageWidth * f) / 2, (ch - Aozora.PageHeight * f) / 2, System.Drawing.Drawing2D.MatrixOrder.Prepend)
-        matx.Scale(f, f, System.Drawing.Drawing2D.MatrixOrder.Append)
+        matx.Scale(f, f, System.Drawing.Drawing2D.MatrixOrder.Prepend)
 
         Select Case cmdReadRole.SelectedIndex
             Case 1
