@@ -125,7 +125,7 @@ Start:
                 If g.bBatch Then
                     Console.WriteLine(msg)
                 Else
-                    Dim Rtn As MsgBoxResult = MsgBox(msg, MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2)
+                    Dim Rtn As MsgBoxResult = MsgBox(msg, MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.Critical Or MsgBoxStyle.DefaultButton2)
                     If Rtn = MsgBoxResult.Retry Then
                         Continue While
                     ElseIf Rtn = MsgBoxResult.Abort Then
@@ -223,6 +223,7 @@ HttpDownload:
 
                 If Not System.IO.File.Exists(file) Then
                     Console.WriteLine(Path.GetFileName(file) & "が見つかりませんでした。")
+                    bBusy = False
                     Exit Sub
                 End If
 
@@ -241,6 +242,7 @@ HttpDownload:
                     If ListHeader <> "CHAINLP_AOZORA_LIST,1" Then
                         sr.Close()
                         sr.Dispose()
+                        bBusy = False
                         Exit Sub
                     End If
                     FirstURL = sr.ReadLine
@@ -252,6 +254,8 @@ HttpDownload:
                     ' A count line that is not a number throws and ends the load in the Catch.
                     listCount = sr.ReadLine
                 Catch ex As Exception
+                    If sr IsNot Nothing Then sr.Close()
+                    bBusy = False
                     Exit Sub
                 End Try
 
@@ -268,6 +272,9 @@ HttpDownload:
                     Aozora.Pages.Clear()
                     Call SetInputFile(FirstURL, , False, False)
                     If Aozora.Pages.Count = 0 Then
+                        sr.Close()
+                        sr.Dispose()
+                        bBusy = False
                         Exit Sub
                     Else
                         ' A non-empty YomouNovelEx means a detailed summary came back, so it is
@@ -398,7 +405,7 @@ HttpDownload:
                                     Aozora.Pages(0).Midashi = ""
                                 Else
                                     Aozora.Pages.RemoveAt(0)
-                                    Aozora.Pages(0).Midashi = title_
+                                    If Aozora.Pages.Count > 0 Then Aozora.Pages(0).Midashi = title_
                                 End If
                                 CAozora.CPageInfo.AoIsSubOutlie = False
                             Else
@@ -457,7 +464,7 @@ DLListStope:
                 ' When nothing was collected, the state from the last nested load is left as it
                 ' is.
                 If detalilPages.Count = 0 Then
-                    Exit Sub
+                    GoTo EndLoad
                 Else
                     ' Merged pages and lines replace the last chapter's data, and the book details
                     ' come from the list header.
@@ -658,7 +665,7 @@ DLListStope:
                         Aozora.PageHeight = Convert.ToInt32(numHeight.Value)
                 End Select
 
-                Select Case FileExt
+                Select Case FileExt.ToLower
                     Case ".htm", ".html"
                         FileMode = eFileMode.HTML
                     Case ".xml"
