@@ -90,7 +90,11 @@ Partial Public Class frmMain
                 ' the old thumbnail in place.
                 pic = New Bitmap(fileOpen.FileName)
                 If pic IsNot Nothing Then
-                    If DOC_DocInfo.Thum.ThumTrim Then pic = CImageConv.Trim(pic, intBWLevel, 0, 0, g.bIsMultiCore)
+                    If DOC_DocInfo.Thum.ThumTrim Then
+                        Dim src As Bitmap = pic
+                        pic = CImageConv.Trim(pic, intBWLevel, 0, 0, g.bIsMultiCore)
+                        If pic IsNot src Then src.Dispose()
+                    End If
                     DOC_DocInfo.SetTumbnail(pic, Me.Font, 1.0F, g.bIsMultiCore)
                 End If
                 pic.Dispose()
