@@ -70,79 +70,80 @@ Partial Public Class frmMain
 
         Select Case prio
             Case eArcPrio.Dialog
-                Dim frmText As New frmSelect
-                frmText.radPicture.Enabled = picCount > 0
-                frmText.radAozora.Enabled = txtCount > 0
-                If frmText.radPicture.Enabled = True Then
-                    frmText.radPicture.Checked = True
-                    frmText.radAozora.Checked = False
-                    frmText.lstAozora.Enabled = False
-                Else
-                    frmText.radPicture.Checked = False
-                    frmText.radAozora.Checked = True
-                    frmText.lstAozora.Enabled = True
-                End If
-
-                If g.EN Then
-                    frmText.radPicture.Text = "&Sequential image - fig:" & CStr(picCount)
-                Else
-                    frmText.radPicture.Text = "連番画像(&P) - " & CStr(picCount) & "枚"
-                End If
-
-                If bIsAozoraText = True Then
-                    If frmText.radAozora.Enabled = True Then
-                        frmText.radAozora.Checked = True
-                    End If
-                Else '連番デフォルト
+                Using frmText As New frmSelect
+                    frmText.radPicture.Enabled = picCount > 0
+                    frmText.radAozora.Enabled = txtCount > 0
                     If frmText.radPicture.Enabled = True Then
                         frmText.radPicture.Checked = True
+                        frmText.radAozora.Checked = False
+                        frmText.lstAozora.Enabled = False
+                    Else
+                        frmText.radPicture.Checked = False
+                        frmText.radAozora.Checked = True
+                        frmText.lstAozora.Enabled = True
                     End If
-                End If
 
-                Dim ext2 As String
-                ToolStripProgressBar1.Value = 0
-                ToolStripProgressBar1.Maximum = al.Count
-                For Each info As Arc.INDIVIDUALINFO In al
-                    ext2 = LCase(Path.GetExtension(info.szFileName))
-                    Select Case ext2
-                        Case ".txt", ".text"
-                            frmText.lstAozora.Items.Add(info.szFileName)
-                    End Select
-                    ToolStripProgressBar1.PerformStep()
-                Next
-                ToolStripProgressBar1.Value = 0
-
-                If frmText.lstAozora.Items.Count > 0 Then
-                    frmText.lstAozora.SelectedIndex = 0
-                End If
-
-                If frmText.ShowDialog(Me) = DialogResult.OK Then
-                    If frmText.radPicture.Checked = True Then
-                        retInfo.dwOriginalSize = 0
-                        retInfo.szFileName = ""
-                        Return retInfo
+                    If g.EN Then
+                        frmText.radPicture.Text = "&Sequential image - fig:" & CStr(picCount)
+                    Else
+                        frmText.radPicture.Text = "連番画像(&P) - " & CStr(picCount) & "枚"
                     End If
-                    If frmText.radAozora.Checked = True Then
-                        Dim infoText As Arc.INDIVIDUALINFO
-                        ToolStripProgressBar1.Value = 0
-                        ToolStripProgressBar1.Maximum = al.Count
-                        For Each info As Arc.INDIVIDUALINFO In al
-                            ' The entry is matched by its name as shown in the list, so the first
-                            ' of any duplicate names wins.
-                            If frmText.lstAozora.Text = info.szFileName Then
-                                ToolStripProgressBar1.Value = 0
-                                infoText = info
-                                Return infoText
-                            End If
-                            ToolStripProgressBar1.PerformStep()
-                        Next
+
+                    If bIsAozoraText = True Then
+                        If frmText.radAozora.Enabled = True Then
+                            frmText.radAozora.Checked = True
+                        End If
+                    Else '連番デフォルト
+                        If frmText.radPicture.Enabled = True Then
+                            frmText.radPicture.Checked = True
+                        End If
                     End If
-                End If
-                ' Closing the dialog without OK, or with neither option checked, cancels.
-                ToolStripProgressBar1.Value = 0
-                retInfo.dwOriginalSize = 0
-                retInfo.szFileName = "cancel"
-                Return retInfo
+
+                    Dim ext2 As String
+                    ToolStripProgressBar1.Value = 0
+                    ToolStripProgressBar1.Maximum = al.Count
+                    For Each info As Arc.INDIVIDUALINFO In al
+                        ext2 = LCase(Path.GetExtension(info.szFileName))
+                        Select Case ext2
+                            Case ".txt", ".text"
+                                frmText.lstAozora.Items.Add(info.szFileName)
+                        End Select
+                        ToolStripProgressBar1.PerformStep()
+                    Next
+                    ToolStripProgressBar1.Value = 0
+
+                    If frmText.lstAozora.Items.Count > 0 Then
+                        frmText.lstAozora.SelectedIndex = 0
+                    End If
+
+                    If frmText.ShowDialog(Me) = DialogResult.OK Then
+                        If frmText.radPicture.Checked = True Then
+                            retInfo.dwOriginalSize = 0
+                            retInfo.szFileName = ""
+                            Return retInfo
+                        End If
+                        If frmText.radAozora.Checked = True Then
+                            Dim infoText As Arc.INDIVIDUALINFO
+                            ToolStripProgressBar1.Value = 0
+                            ToolStripProgressBar1.Maximum = al.Count
+                            For Each info As Arc.INDIVIDUALINFO In al
+                                ' The entry is matched by its name as shown in the list, so the first
+                                ' of any duplicate names wins.
+                                If frmText.lstAozora.Text = info.szFileName Then
+                                    ToolStripProgressBar1.Value = 0
+                                    infoText = info
+                                    Return infoText
+                                End If
+                                ToolStripProgressBar1.PerformStep()
+                            Next
+                        End If
+                    End If
+                    ' Closing the dialog without OK, or with neither option checked, cancels.
+                    ToolStripProgressBar1.Value = 0
+                    retInfo.dwOriginalSize = 0
+                    retInfo.szFileName = "cancel"
+                    Return retInfo
+                End Using
 
             ' Among the text files that IsAozora accepts, the largest one is used. If none passes,
             ' the archive is loaded as images even when it holds no pictures.
