@@ -28,7 +28,7 @@ Public Class frmSelectFont
                                                     "そのときの配置の横方向の補正値を文字サイズからの比率で指定します。")
             ToolTip1.SetToolTip(numAoTateRHoseiY, ToolTip1.GetToolTip(numAoTateRHoseiX).Replace("横", "縦"))
             ToolTip1.SetToolTip(numAoTatenakayokoHoseiX, "フォント埋め込みPDF出力する際の、縦中横の配置の横方向の補正値を文字サイズからの比率で指定します。")
-            ToolTip1.SetToolTip(numAoTatenakayokoHoseiY, ToolTip1.GetToolTip(numAoTatenakayokoHoseiX))
+            ToolTip1.SetToolTip(numAoTatenakayokoHoseiY, ToolTip1.GetToolTip(numAoTatenakayokoHoseiX).Replace("横方向", "縦方向"))
             ToolTip1.SetToolTip(numAoFigmojiHoseiX, "フォント埋め込みPDF出力する際の、画像外字の配置の横方向の補正値を文字サイズからの比率で指定します。")
             ToolTip1.SetToolTip(numAoFigmojiHoseiY, ToolTip1.GetToolTip(numAoFigmojiHoseiX).Replace("横", "縦"))
             ToolTip1.SetToolTip(numAoTateRubyHoseiX, "フォント埋め込みPDF出力する際の、縦書きルビの配置の横方向の補正値を文字サイズからの比率で指定します。")
@@ -142,8 +142,8 @@ Public Class frmSelectFont
                 cmbAoGothic.Items.Add(fname)
                 msg.Text = fname
             ElseIf ext = ".ttf" Then
+                Dim pfc As New Drawing.Text.PrivateFontCollection()
                 Try
-                    Dim pfc As New Drawing.Text.PrivateFontCollection()
                     pfc.AddFontFile(fc)
                     ' For a .ttf, only the first family is used.
                     Dim ffm As Drawing.FontFamily = pfc.Families.GetValue(0)
@@ -163,6 +163,7 @@ Public Class frmSelectFont
                     pfc.Dispose()
                     msg.Text = fname
                 Catch ex As Exception
+                    pfc.Dispose()
                     ' A .ttf that PrivateFontCollection cannot open is still listed, by file name
                     ' alone, without the IsZenkaku check.
                     Dim fname As String = IO.Path.GetFileName(fc)
@@ -187,6 +188,8 @@ Public Class frmSelectFont
                     ' When it does, every family in it is listed.
                     If IsExist = False Then
                         '全角フォント名がないならスキップ
+                        pfc.Dispose()
+                        Prog.Value += 1
                         Continue For
                     End If
 
