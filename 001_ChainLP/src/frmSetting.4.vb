@@ -2,7 +2,7 @@ Partial Public Class frmSetting
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Both checks run before anything is copied, so a rejected format and depth pair leaves every
+    ''' The checks run before anything is copied, so rejected input leaves every
     ''' owner setting unchanged. DialogResult is set only at the very end, so an early Exit Sub
     ''' keeps the dialog open for correction.
     ''' </summary>
@@ -29,6 +29,16 @@ Partial Public Class frmSetting
                 MsgBox("JPEG Format:Depth setting Error.", MsgBoxStyle.Exclamation)
             Else
                 MsgBox("画像形式としてJPEGを選択した場合は、色深度には24bitか8bitしか指定できません。", MsgBoxStyle.Exclamation)
+            End If
+            Exit Sub
+        End If
+
+        '著者・目次記号は空にできない
+        If cmbGetAuthor.Text.Length = 0 Or cmbGetMokuji.Text.Length = 0 Then
+            If g.EN = True Then
+                MsgBox("Author/Contents mark setting Error.", MsgBoxStyle.Exclamation)
+            Else
+                MsgBox("著者名・目次の記号を空にすることはできません。", MsgBoxStyle.Exclamation)
             End If
             Exit Sub
         End If
@@ -156,10 +166,9 @@ Partial Public Class frmSetting
         objOwner.bVolume = chkVolume.Checked
         objOwner.bGetAuthor = chkGetAuthor.Checked
         objOwner.bChangeTitle = chkChangeTitle.Checked
-        ' cmbGetAuthor.Text must not be empty, because Substring(0, 1) throws on an empty string
-        ' and the settings above are already copied by then. The first character is the start mark
-        ' and the optional second is the end mark. For "ab", the start is "a" and the end is "b".
-        ' For "a", the end is "". A third or later character is ignored.
+        ' cmbGetAuthor.Text is not empty here, as the check above refuses that. The first character
+        ' is the start mark and the optional second is the end mark. For "ab", the start is "a" and
+        ' the end is "b". For "a", the end is "". A third or later character is ignored.
         objOwner.strGetAuthorS = cmbGetAuthor.Text.Substring(0, 1)
         If cmbGetAuthor.Text.Length = 1 Then
             objOwner.strGetAuthorE = ""
@@ -170,8 +179,7 @@ Partial Public Class frmSetting
 
         '目次取り出し
         objOwner.bGetMokuji = chkGetMokuji.Checked
-        ' This follows the same one- or two-character rule as the author marks. Empty text throws
-        ' here too.
+        ' This follows the same one- or two-character rule as the author marks.
         objOwner.strGetMokujiS = cmbGetMokuji.Text.Substring(0, 1)
         If cmbGetMokuji.Text.Length = 1 Then
             objOwner.strGetMokujiE = ""
