@@ -99,7 +99,7 @@ Partial Public Class frmSetting
     End Sub
 
     Private Sub numTextFontSize_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles numTextFontSize.ValueChanged
-        pnlTextHint.Font = New Font(pnlTextHint.Font.Name, CSng(numTextFontSize.Value))
+        pnlTextHint.Font = New Font(pnlTextHint.Font.Name, CSng(numTextFontSize.Value), pnlTextHint.Font.Style)
         ' This must run after the text preview is rebuilt, because the bold size is read from
         ' pnlTextHint.
         pnlBoldHint.Font = New Font(pnlBoldHint.Font.Name, pnlTextHint.Font.Size, pnlBoldHint.Font.Style, pnlBoldHint.Font.Unit, pnlBoldHint.Font.GdiCharSet)
@@ -465,6 +465,9 @@ Partial Public Class frmSetting
 
         Catch ex As Exception
             MsgBox("フォントの列挙に失敗しました。フォントが反映できませんでした。")
+            Me.Enabled = True
+            Cursor.Current = Cursors.Default
+            Me.Cursor = Cursors.Default
             Exit Sub
         End Try
 
@@ -556,20 +559,22 @@ Partial Public Class frmSetting
                 retTable.Add(FontName)
 
             ElseIf FontExt = ".ttf" Then
+                Dim pfc As System.Drawing.Text.PrivateFontCollection = Nothing
                 Try
-                    Dim pfc As New System.Drawing.Text.PrivateFontCollection()
+                    pfc = New System.Drawing.Text.PrivateFontCollection()
                     pfc.AddFontFile(Font1)          '読み込み
                     Dim ff As System.Drawing.FontFamily = pfc.Families(0)
                     Dim fName As String = ff.Name
                     If CAozora.IsZenkaku(fName) Then
                         fName = fName & " [" & System.IO.Path.GetFileName(Font1) & "]"
                     End If
-                    pfc.Dispose()
                     msg.Text = fName
                     retTable.Add(fName)
                 Catch ex As Exception
                     Dim fName As String = Path.GetFileName(Font1)
                     retTable.Add(fName)
+                Finally
+                    If pfc IsNot Nothing Then pfc.Dispose()
                 End Try
             ElseIf FontExt = ".ttc" Then
                 Try
@@ -584,7 +589,10 @@ Partial Public Class frmSetting
                             Exit For
                         End If
                     Next
-                    If Not Cont Then Continue For
+                    If Not Cont Then
+                        pfc.Dispose()
+                        Continue For
+                    End If
                     ' The index is the face's position in pfc.Families, e.g. the second face is
                     ' written as "[x.ttc,1]".
                     Dim idxCount As Integer = 0
