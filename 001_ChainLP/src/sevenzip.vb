@@ -41,7 +41,7 @@ Public Class SevenZip
     End Function
 
     ' アーカイブから取り出す
-    <DllImport("7-ZIP32.DLL", CharSet:=CharSet.Ansi)> _
+    <DllImport("7-ZIP32.DLL", EntryPoint:="SevenZip", CharSet:=CharSet.Ansi)> _
     Public Shared Function bn(hwnd As IntPtr, ByVal szCmdLine As String, ByVal szOutput As String, dwSize As Integer) As Integer
 
     End Function
@@ -53,7 +53,7 @@ Public Class SevenZip
     End Function
 
     ' アーカイブしながらフォルダを作成する
-    <DllImport("7-ZIP32.DLL", CharSet:=CharSet.Ansi)> _
+    <DllImport("7-ZIP32.DLL", EntryPoint:="SevenZip", CharSet:=CharSet.Ansi)> _
     Public Shared Function bp(hwnd As IntPtr, ByVal szCmdLine As String, szOutput As String, dwSize As Integer) As Integer
     End Function
 
@@ -62,8 +62,8 @@ Public Class SevenZip
     ''' dwSize must not exceed the array's length.
     ''' </summary>
     <DllImport("7-ZIP32.DLL", CharSet:=CharSet.Ansi)> _
-    Public Shared Function SevenZipExtractMem(hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, lpTime As UInteger, lpwAttr As UShort, _
-                                               lpdwWriteSize As UInteger) As Integer
+    Public Shared Function SevenZipExtractMem(hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, ByRef lpTime As UInteger, ByRef lpwAttr As UShort, _
+                                               ByRef lpdwWriteSize As UInteger) As Integer
 
     End Function
 
@@ -71,8 +71,8 @@ Public Class SevenZip
     ''' Takes the same arguments, in the same order, as SevenZipExtractMem.
     ''' </summary>
     <DllImport("7-ZIP32.DLL", CharSet:=CharSet.Ansi)> _
-    Public Shared Function SevenZipCompressMem(hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, lpTime As UInteger, lpwAttr As UShort, _
-                                               lpdwWriteSize As UInteger) As Integer
+    Public Shared Function SevenZipCompressMem(hWnd As IntPtr, ByVal szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, ByRef lpTime As UInteger, ByRef lpwAttr As UShort, _
+                                               ByRef lpdwWriteSize As UInteger) As Integer
 
     End Function
 
