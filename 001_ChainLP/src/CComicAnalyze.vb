@@ -958,7 +958,7 @@ Public Class CComicAnalyze
                                                           BW(lX + iy * Width) = False
                                                       Else
                                                           BW(lX + iy * Width) = True
-                                                          HLiner(lX) += 1
+                                                          System.Threading.Interlocked.Increment(HLiner(lX))
                                                           VLiner(iy) += 1
                                                           nHitCount += 1
                                                       End If
@@ -987,7 +987,7 @@ Public Class CComicAnalyze
                                                       Dim lpX As Integer = MyStride * iy + lX * MyBitWide + ch
                                                       If (BitImage(lpX) <= BWLevelUp) And (BitImage(lpX) >= BWLevelDown) Then
                                                           BW(lX + iy * Width) = True
-                                                          HLiner(lX) += 1
+                                                          System.Threading.Interlocked.Increment(HLiner(lX))
                                                           VLiner(iy) += 1
                                                           nHitCount += 1
                                                       Else
@@ -2019,7 +2019,7 @@ BToT:
         For I = 0 To 255
             Dim val As Long = IIf(I < Half, _
                     ((I - Min) * y2), _
-                    ((I - Half - Min + 1) * y1 + 128))
+                    ((I - Half + 1) * y1 + 128))
             If val < 0 Then val = 0
             If val > 255 Then val = 255
             col(I) = val
