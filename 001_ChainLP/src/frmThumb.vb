@@ -63,9 +63,9 @@ Public Class frmThumb
         W = m_WorkThum.ThumImage.Width
         H = m_WorkThum.ThumImage.Height
 
-        ' The image is drawn unscaled and centred in the clip rectangle. A 200-wide clip and an
+        ' The image is drawn unscaled and centred in the panel. A 200-wide panel and an
         ' 80-wide image leave a 60-pixel left margin.
-        e.Graphics.DrawImage(m_WorkThum.ThumImage, New Rectangle((e.ClipRectangle.Width - W) / 2, (e.ClipRectangle.Height - H) / 2, W, H), New Rectangle(0, 0, W, H), GraphicsUnit.Pixel)
+        e.Graphics.DrawImage(m_WorkThum.ThumImage, New Rectangle((pnlThumb.ClientRectangle.Width - W) / 2, (pnlThumb.ClientRectangle.Height - H) / 2, W, H), New Rectangle(0, 0, W, H), GraphicsUnit.Pixel)
 
     End Sub
 
