@@ -1690,7 +1690,9 @@ LABEXIT:
             End Try
 
             Try
-                pic = DirectCast(Bitmap.FromStream(fs), Bitmap)
+                Using img As Image = Image.FromStream(fs)
+                    pic = New Bitmap(img)
+                End Using
             Catch ex As Exception
                 pic = Nothing
             End Try
@@ -1716,7 +1718,9 @@ LABEXIT:
                 Dim mx As New IO.MemoryStream(arr)
                 Try
                     ' A file that cannot be decoded gives Nothing rather than an exception.
-                    pic = DirectCast(Bitmap.FromStream(mx), Bitmap)
+                    Using img As Image = Image.FromStream(mx)
+                        pic = New Bitmap(img)
+                    End Using
                 Catch ex As Exception
                     pic = Nothing
                 End Try
