@@ -42,7 +42,7 @@ Public Class SevenZip
 
     ' アーカイブから取り出す
     <DllImport("7-ZIP32.DLL", EntryPoint:="SevenZip", CharSet:=CharSet.Ansi)> _
-    Public Shared Function bn(hwnd As IntPtr, ByVal szCmdLine As String, ByVal szOutput As String, dwSize As Integer) As Integer
+    Public Shared Function SevenZipExtract(hwnd As IntPtr, ByVal szCmdLine As String, ByVal szOutput As String, dwSize As Integer) As Integer
 
     End Function
 
@@ -54,7 +54,7 @@ Public Class SevenZip
 
     ' アーカイブしながらフォルダを作成する
     <DllImport("7-ZIP32.DLL", EntryPoint:="SevenZip", CharSet:=CharSet.Ansi)> _
-    Public Shared Function bp(hwnd As IntPtr, ByVal szCmdLine As String, szOutput As String, dwSize As Integer) As Integer
+    Public Shared Function SevenZipCreateFolder(hwnd As IntPtr, ByVal szCmdLine As String, szOutput As String, dwSize As Integer) As Integer
     End Function
 
     ''' <summary>
