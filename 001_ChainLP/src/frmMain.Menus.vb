@@ -71,9 +71,8 @@ Partial Public Class frmMain
                            Dim BackSide As Boolean
                            Dim grid As DataGridView
 
-                           ' Everything in this body holds gd's lock, so the calls below
-                           ' run it one at a time; the grid rows and ReadImage are only touched
-                           ' while the lock is held.
+                           ' Everything in this body holds gd's lock; the grid rows and
+                           ' ReadImage are only touched while the lock is held.
                            SyncLock gd
                                ' The last batch may be partial: with 10 rows and iCount 4, the
                                ' batch at ii = 8 calls idx 0 to 3, so rows 8 and 9 are read and 10
