@@ -371,7 +371,9 @@ Public Class CPDFdump
             Dim src As Bitmap
             Try
                 fn = New MemoryStream(buff)
-                src = Bitmap.FromStream(fn)
+                Using img As Image = Bitmap.FromStream(fn)
+                    src = New Bitmap(img)
+                End Using
                 fn.Close()
                 fn.Dispose()
             Catch ex As Exception
@@ -393,7 +395,9 @@ Public Class CPDFdump
             Dim src As Bitmap
             Try
                 fn = New MemoryStream(tiff)
-                src = Bitmap.FromStream(fn)
+                Using img As Image = Bitmap.FromStream(fn)
+                    src = New Bitmap(img)
+                End Using
                 fn.Close()
                 fn.Dispose()
             Catch ex As Exception
@@ -813,15 +817,13 @@ Public Class CPDFdump
                         'この後にバイト位置からテキスト化して再登録する
                         'PDFdump_ObjectListをResizeしてしまうとreadxrefの処理に支障があるので
                         'ここで再登録処理を行う
-                        If Not IsLF Then
-                            Dim bpos As Integer = pos
-                            fn.Seek(bpos, SeekOrigin.Begin)
-                            Dim bt As Byte = fn.ReadByte
-                            If bt = &HA Then
-                                bpos += 1
-                            End If
-                            InitSeek(bpos, fn, bEof, pos)
+                        Dim bpos As Integer = pos
+                        fn.Seek(bpos, SeekOrigin.Begin)
+                        Dim bt As Byte = fn.ReadByte
+                        If bt = &HA Then
+                            bpos += 1
                         End If
+                        InitSeek(bpos, fn, bEof, pos)
                         Length = LimitLength(Length, fn, pos)
                         Dim buff(Length - 1) As Byte
                         fn.Read(buff, 0, Length)
