@@ -1489,13 +1489,15 @@ Public Class CLRFdump
         End Try
 
         'オフセット計算用として、どれくらいオフセットが増えたかのラベルを計算で求める
-        Dim laOffset As Integer = byteDefline.Length + 4 - Me.LrfHeader.DocInfoCompSize + lngThumb - Me.LrfHeader.ThumbnailSize
+        ' Before Version 800 the old header lacks the 6 bytes of thumbnail fields, so it is 78
+        ' bytes long and the written 84-byte header moves everything 6 bytes further.
+        Dim oldHeaderSize As Integer = If(Me.LrfHeader.Version >= 800, 84, 78)
+        Dim laOffset As Integer = byteDefline.Length + 4 - Me.LrfHeader.DocInfoCompSize + lngThumb - Me.LrfHeader.ThumbnailSize + 84 - oldHeaderSize
 
         bwWrite.Write(&H460052004CUL)
         ' The written header always has the thumbnail fields because Version is forced to 1000
-        ' here. The 84-byte header assumed at 1458 therefore holds for the output. Only Version is
-        ' changed in LrfHeader. Its size fields and ObjectIndex still describe the old file, and
-        ' 1458 needs those old values.
+        ' here, so it is 84 bytes long. Only Version is changed in LrfHeader. Its size fields and
+        ' ObjectIndex still describe the old file, and the copy below needs those old values.
         LrfHeader.Version = 1000 '字解変換
         bwWrite.Write(LrfHeader.Version)
         bwWrite.Write(LrfHeader.ObfuscationKey)
@@ -1547,16 +1549,15 @@ Public Class CLRFdump
         '画像とかはそのままコピーしよう
         Dim bin() As Byte
         Dim len As UInteger
-        ' The old file's layout is an 84-byte header, then DocInfoCompSize bytes (the 4-byte
-        ' inflated size plus the compressed XML), then ThumbnailSize bytes of thumbnail. Object
-        ' data starts right after that. For example, with 500 and 3000 the copy starts at byte
-        ' 3584. This relies on the old file's header having the thumbnail fields, as Version 800
-        ' or later does.
-        fsLRF.Seek((LrfHeader.DocInfoCompSize + LrfHeader.ThumbnailSize + 84), IO.SeekOrigin.Begin)
+        ' The old file's layout is its header (oldHeaderSize bytes), then DocInfoCompSize bytes
+        ' (the 4-byte inflated size plus the compressed XML), then ThumbnailSize bytes of
+        ' thumbnail. Object data starts right after that. For example, with an 84-byte header,
+        ' 500 and 3000 the copy starts at byte 3584.
+        fsLRF.Seek((LrfHeader.DocInfoCompSize + LrfHeader.ThumbnailSize + oldHeaderSize), IO.SeekOrigin.Begin)
         ' Everything from the end of the thumbnail up to the object index is copied unchanged.
         ' Bytes after the object index are not copied, because the index is rewritten below from
         ' ObjectIndex.
-        len = LrfHeader.ObjectIndexOffset - ((LrfHeader.DocInfoCompSize + LrfHeader.ThumbnailSize) + 84)
+        len = LrfHeader.ObjectIndexOffset - ((LrfHeader.DocInfoCompSize + LrfHeader.ThumbnailSize) + oldHeaderSize)
         ReDim bin(0 To len - 1)
         fsLRF.Read(bin, 0, len)
         fsWrite.Write(bin, 0, len)

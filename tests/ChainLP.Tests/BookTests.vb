@@ -59,8 +59,11 @@ Public Class BookTests
         Assert.True(WriteBook(dir, Path.Combine(outDir, "b.pdf"), False, 2))
         Assert.Equal({"b_001.pdf", "b_002.pdf"}, Directory.GetFiles(outDir).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray)
     End Sub
-    <Fact>
-    Public Sub LrfEditWritesNewTitle()
+    ''' <summary>oldVersion: 版 800 より前の、サムネイル欄の無い 78 バイトのヘッダーに書き換えてから編集する</summary>
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub LrfEditWritesNewTitle(ByVal oldVersion As Boolean)
         Dim dir As String = MakeFolder({"1.png", "2.png"})
         Dim book As String = Path.Combine(dir, "b.lrf")
         Try
@@ -68,6 +71,21 @@ Public Class BookTests
         Finally
             bBatch = False
         End Try
+        If oldVersion Then
+            Dim b As List(Of Byte) = File.ReadAllBytes(book).ToList
+            Dim shift As Integer = 6 + BitConverter.ToInt32(b.ToArray, 80)
+            b.RemoveRange(84 + BitConverter.ToUInt16(b.ToArray, 76), shift - 6)
+            b.RemoveRange(78, 6)
+            Dim a() As Byte = b.ToArray
+            BitConverter.GetBytes(CUShort(799)).CopyTo(a, 8)
+            Dim index As Integer = CInt(BitConverter.ToInt64(a, 24)) - shift
+            BitConverter.GetBytes(CLng(index)).CopyTo(a, 24)
+            BitConverter.GetBytes(BitConverter.ToInt32(a, 72) - shift).CopyTo(a, 72)
+            For i As Integer = 0 To BitConverter.ToInt32(a, 16) - 1
+                BitConverter.GetBytes(BitConverter.ToInt32(a, index + i * 16 + 4) - shift).CopyTo(a, index + i * 16 + 4)
+            Next
+            File.WriteAllBytes(book, a)
+        End If
         Dim lrf As New CLRFdump, info As New CDocInfo
         Assert.True(lrf.LoadLRF(book, info, New ArrayList))
         info.Title = "新題"
@@ -76,6 +94,11 @@ Public Class BookTests
         Assert.True(New CLRFdump().LoadLRF(book, info2, New ArrayList))
         Assert.Equal("新題", info2.Title)
         Assert.True(File.Exists(book & ".bak") Or File.Exists(Path.ChangeExtension(book, ".bak")))
+        Dim c() As Byte = File.ReadAllBytes(book)
+        Dim at As Integer = CInt(BitConverter.ToInt64(c, 24))
+        For i As Integer = 0 To BitConverter.ToInt32(c, 16) - 1
+            Assert.Equal(&HF500US, BitConverter.ToUInt16(c, BitConverter.ToInt32(c, at + i * 16 + 4)))
+        Next
     End Sub
     <Fact>
     Public Sub PdfPagesSaveAsFiles()
@@ -90,6 +113,20 @@ Public Class BookTests
             Next
         End Using
         Assert.Equal(3, Directory.GetFiles(outDir, "*.jpg").Length)
+    End Sub
+    <Fact>
+    Public Sub PdfWithObjectStreamsListsItsImage()
+        Dim pdf As String = Path.Combine(MakeFolder({}), "c.pdf")
+        Dim doc As New iTextSharp.text.Document
+        iTextSharp.text.pdf.PdfWriter.GetInstance(doc, New FileStream(pdf, FileMode.Create)).SetFullCompression()
+        doc.Open()
+        Using ms As New MemoryStream
+            MakePage("1", 200, 300).Save(ms, Imaging.ImageFormat.Jpeg)
+            doc.Add(iTextSharp.text.Image.GetInstance(ms.ToArray))
+        End Using
+        doc.Close()
+        Assert.Contains("/ObjStm", Text.Encoding.ASCII.GetString(File.ReadAllBytes(pdf)))
+        Assert.Equal(1, CPDFdump.LoadPDF(pdf).Count)
     End Sub
     <Fact>
     Public Sub PdfFlatePagesSaveAsImagesInOriginalMode()
