@@ -260,7 +260,7 @@ Public Class CAozoraCard
                         Continue While
                     End If
                     ' 外部リンクは無視（ドメインのみ？）
-                    If html.Length > 4 And html.Substring(0, 4) = "http" And Not html.Contains(".zip") And Not html.Contains(".txt") Then
+                    If html.Length > 4 AndAlso html.Substring(0, 4) = "http" And Not html.Contains(".zip") And Not html.Contains(".txt") Then
                         Continue While
                     End If
                     ' カタログ名未指定を無視
@@ -1213,7 +1213,7 @@ Public Class CAozoraCard
         If last = 0 Then
             Return txt
         Else
-            Return txt.Substring(last + 1)
+            Return txt.Substring(last)
         End If
     End Function
 

@@ -350,7 +350,7 @@ Public Class CImage2Doc
                 objStream.WriteLine("<html xmlns=""http://www.w3.org/1999/xhtml"" xmlns:xlink=""http://www.w3.org/1999/xlink"">")
                 objStream.WriteLine("<head>")
                 objStream.WriteLine("<meta http-equiv=""Content-Type"" content=""text/html; charset=utf-8""/>")
-                objStream.WriteLine("<title>" & DocInfo.Title & "</title>")
+                objStream.WriteLine("<title>" & System.Security.SecurityElement.Escape(DocInfo.Title) & "</title>")
                 objStream.WriteLine("<link href=""resources/index_0.css"" type=""text/css"" charset=""UTF-8"" rel=""stylesheet""/>")
                 objStream.WriteLine("</head>")
                 objStream.WriteLine("<body>")
@@ -763,6 +763,7 @@ Public Class CImage2Doc
         ' Empty title or author is written as "Unknown".
         If title = "" Then title = "Unknown"
         If auther = "" Then auther = "Unknown"
+        title = System.Security.SecurityElement.Escape(title) : auther = System.Security.SecurityElement.Escape(auther)
         Dim filename As String = tmpdir & "metadata.opf"
         Dim objStream As System.IO.StreamWriter
         Try
@@ -922,7 +923,7 @@ Public Class CImage2Doc
                 objStream.WriteLine("<navPoint id=""" & System.Guid.NewGuid.ToString & """ playOrder=""" & seq.ToString("0") & """>")
                 ' title
                 objStream.WriteLine("<navLabel>")
-                objStream.WriteLine("<text>" & title2 & "</text>")
+                objStream.WriteLine("<text>" & System.Security.SecurityElement.Escape(title2) & "</text>")
                 objStream.WriteLine("</navLabel>")
                 objStream.WriteLine("<content src=""content/" & IO.Path.GetFileName(filename2) & """/>")
                 objStream.WriteLine("</navPoint>")

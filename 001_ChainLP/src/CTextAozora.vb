@@ -547,6 +547,7 @@ Public Class CTextAozora
             End If
             buff = buff.Substring(iPos - 1)
             iPos = InStr(LCase(buff), ">")
+            If iPos <= 0 Then meta = "" : Exit While
             meta = buff.Substring(0, iPos)
             meta = meta.ToLower
             If meta.Contains("text/html") And meta.Contains("charset=") Then Exit While
@@ -729,10 +730,10 @@ Public Class CTextAozora
                                         txtBox.AppendText("<SKIP>")
                                     End If
                                 Else
-                                    ' A src without "http:" is joined to the page URL up to its
-                                    ' last "/". A page ".../dir/page.html" with src "a.jpg" gives
-                                    ' ".../dir/a.jpg".
-                                    If FigFile.Contains("http:") = False Then
+                                    ' A src without "http:" or "https:" is joined to the page URL
+                                    ' up to its last "/". A page ".../dir/page.html" with src
+                                    ' "a.jpg" gives ".../dir/a.jpg".
+                                    If FigFile.Contains("http:") = False And FigFile.Contains("https:") = False Then
                                         Dim i As Integer = InStrRev(htmlUrl, "/")
                                         If i > 0 Then
                                             FigFile = htmlUrl.Substring(0, i) & FigFile
@@ -1004,7 +1005,7 @@ LABEXIT:
                 ' kept as text.
                 If bCdata Then
                     val &= CStr(c)
-                    If val.Length > 3 Then
+                    If val.Length >= 3 Then
                         If val.Substring(val.Length - 3) = "]]>" Then
                             val = val.Substring(0, val.Length - 3)
                             bCdata = False
@@ -1027,6 +1028,7 @@ LABEXIT:
                             If LCase(tgName).Contains("<item") Or _
                                     LCase(tgName).Contains("<entry") Or _
                                     LCase(tgName).Contains("</source") Then
+                                bPubDate = False
                                 rss.Title = ""
                                 rss.PubDate = ""
                                 rss.Description = ""
@@ -1035,9 +1037,9 @@ LABEXIT:
                                 rss.Title = ""
                                 val = ""
                             ElseIf LCase(tgName).Contains("</title") Then
-                                ' The first title and the first date in the file belong to the
-                                ' channel and go to RssTitle and RssPubDate. Later ones belong to
-                                ' items.
+                                ' The first title, and a date before the first item, belong to
+                                ' the channel and go to RssTitle and RssPubDate. Later ones belong
+                                ' to items.
                                 If bTitle Then
                                     Me.RssTitle = Trim(val.Replace(ControlChars.Tab, " "))
                                     bTitle = False
@@ -2241,9 +2243,9 @@ LABEXIT:
             Dim line As cALine = Aozora.Lines(idx)
             idx += 1
             bEnd = (idx >= Aozora.Lines.Count)
-            ' The heading is read from Lines(idx + 1), the line after the next one to be written.
-            If idx + 1 < Aozora.Lines.Count Then
-                Dim laterLine As cALine = Aozora.Lines(idx + 1)
+            ' The heading is read from Lines(idx), the next line to be written.
+            If idx < Aozora.Lines.Count Then
+                Dim laterLine As cALine = Aozora.Lines(idx)
                 indexMidashi = laterLine.Midashi
             Else
                 indexMidashi = ""

@@ -37,10 +37,11 @@ Public Class BatchLPTests
     <Fact>
     Public Sub TextKindWritesEpubHoldingTheText()
         Dim dir As String = MakeFolder({})
-        Dim txt As String = Work(dir, "aki.txt", "秋の山", "鈴木花子", "第一章［＃「第一章」は大見出し］" & vbCrLf & "　秋の山は紅葉《もみじ》で燃えるようだった。")
+        Dim txt As String = Work(dir, "aki.txt", "秋の山", "鈴木花子", "第一章［＃「第一章」は大見出し］" & vbCrLf & "　秋の山は紅葉《もみじ》で燃えるようだった。" & vbCrLf & "第二章［＃「第二章」は大見出し］" & vbCrLf & "　冬の山は雪で白かった。")
         Dim epub As String = Path.Combine(dir, "aki.epub")
         Assert.Equal(0, Batch({txt, epub, "秋の山", "", "鈴木花子", "", "default", "text"}))
-        Assert.Contains("で燃えるようだった。", Entries(epub, ".xhtml"))
+        ' 第一章の頁は見出しの行から始まり、第二章の見出しの前で終わる
+        Assert.Contains("で燃えるようだった。", Entries(epub, "index_0001.xhtml"))
         Assert.Contains("<text>第一章</text>", Entries(epub, ".ncx"))
         Assert.Contains("<dc:title>秋の山</dc:title>", Entries(epub, ".opf"))
     End Sub
@@ -52,13 +53,14 @@ Public Class BatchLPTests
         Dim b As String = Work(dir, "b.txt", "秋の山", "鈴木花子", "　秋の山は紅葉《もみじ》で燃えるようだった。")
         ' frmAozoraBatch の結合 (btnFusion) が書く形
         Dim lst As String = Path.Combine(dir, "w.lst")
-        File.WriteAllLines(lst, {"CHAINLP_AOZORA_LIST,1", "", "春と秋", "", "作者", "", "", "2",
-                                 """" & a & """ ""春の海"" ""山田太郎"" """"", """" & b & """ ""秋の山"" ""鈴木花子"" """""})
+        File.WriteAllLines(lst, {"CHAINLP_AOZORA_LIST,1", "", "春&秋", "", "作者", "", "", "2",
+                                 """" & a & """ ""春の海"" ""山田太郎"" """"", """" & b & """ ""秋の山&川"" ""鈴木花子"" """""})
         Dim epub As String = Path.Combine(dir, "both.epub")
-        Assert.Equal(0, Batch({lst, epub, "春と秋", "", "作者", "", "default", "graphics"}))
+        Assert.Equal(0, Batch({lst, epub, "春&秋", "", "作者", "", "default", "graphics"}))
         Dim ncx As String = Entries(epub, ".ncx")
         Assert.True(ncx.IndexOf("春の海") > 0 And ncx.IndexOf("春の海") < ncx.IndexOf("秋の山"), ncx)
-        Assert.Contains("<dc:title>春と秋</dc:title>", Entries(epub, ".opf"))
+        Assert.Contains("<text>秋の山&amp;川</text>", ncx)
+        Assert.Contains("<dc:title>春&amp;秋</dc:title>", Entries(epub, ".opf"))
     End Sub
 
     ''' <summary>

@@ -18,7 +18,7 @@ Public Class WebTests
 
         Public Sub New()
             Dim A As String = "www.aozora.gr.jp/"
-            W(A & "index_pages/person_all.html", "<a name=""sec1"">あ行</a>" & vbLf & "<li><a href=""person1.html"">見本 太郎</a></li>")
+            W(A & "index_pages/person_all.html", "<a name=""sec1"">あ行</a>" & vbLf & "<li><a href=""person1.html"">見本 太郎</a></li>" & vbLf & "<li><a href=""p2"">見本 次郎</a></li>")
             W(A & "index_pages/person1.html", "<li><a href=""../cards/000001/card1.html"">吾輩は猫である</a></li>")
             W(A & "cards/000001/card1.html", "<td>作品名：</td><td>吾輩は猫である</td>" & vbLf & "<a href=""./files/1_ruby_1.zip"">zip</a>")
             Directory.CreateDirectory(Path.Combine(Root, A & "cards/000001/files"))
@@ -39,6 +39,8 @@ Public Class WebTests
                 W("feed.example.com/" & i & ".html", "<html><body><p>お知らせ" & i & "の本文。</p></body></html>")
             Next
             W("feed.example.com/rss.xml", "<?xml version=""1.0"" encoding=""UTF-8""?><rss version=""2.0""><channel><title>見本ニュース</title><pubDate>Mon, 01 Jan 2024 09:00:00 +0900</pubDate>" & items & "</channel></rss>")
+            ' チャンネルに日付が無く、項目の説明が空の CDATA
+            W("feed.example.com/rss2.xml", "<?xml version=""1.0"" encoding=""UTF-8""?><rss version=""2.0""><channel><title>見本ニュース</title>" & items.Replace("</title>", "</title><description><![CDATA[]]></description>") & "</channel></rss>")
             Directory.CreateDirectory(Path.Combine(Root, "amazon"))
             Using bmp As Bitmap = MakePage("表紙", 120, 170)
                 bmp.Save(Path.Combine(Root, "amazon/吾輩は猫である.jpg"), ImageFormat.Jpeg)
@@ -86,8 +88,9 @@ Public Class WebTests
         Return New CAozoraCard With {.bProxy = True, .ProxyUrl = "127.0.0.1", .ProxyPort = web.Port.ToString, .RetryCount = 1, .ReteyWait = 0, .DownloadWait = 0}
     End Function
 
-    Private Function OpenUrl(ByVal url As String) As frmMain
-        bBatch = False
+    ''' <summary>batch: 失敗をメッセージ箱でなくコンソールに出す</summary>
+    Private Function OpenUrl(ByVal url As String, Optional ByVal batch As Boolean = False) As frmMain
+        bBatch = batch
         Dim frm As New frmMain
         frm.Show()
         frm.AozoraCard = Card()
@@ -100,6 +103,7 @@ Public Class WebTests
         Dim c As CAozoraCard = Card()
         c.Init()
         Assert.Equal("見本 太郎", c.TopList(0).Name)
+        Assert.Equal("見本 次郎", c.TopList(1).Name)
         Dim author As String = CAozoraCard.GetNoneLinkUrl(c.TopUrl) & c.TopList(0).link
         Dim works As ArrayList = c.GetAozoraList(author)
         Assert.Equal("吾輩は猫である", works(0).Name)
@@ -122,12 +126,27 @@ Public Class WebTests
         End Using
     End Sub
 
+    <Theory>
+    <InlineData("rss.xml")>
+    <InlineData("rss2.xml")>
+    Public Sub RssFeedOpensItsItems(ByVal feed As String)
+        Try
+            Using frm As frmMain = OpenUrl("http://feed.example.com/" & feed, True)
+                Assert.Contains("お知らせ1の本文。", frm.txtAozora.Text)
+                Assert.Contains("お知らせ2の本文。", frm.txtAozora.Text)
+                Assert.StartsWith("見本ニュース", frm.txtTitle.Text)
+            End Using
+        Finally
+            bBatch = False
+        End Try
+    End Sub
+
     <Fact>
-    Public Sub RssFeedOpensItsItems()
-        Using frm As frmMain = OpenUrl("http://feed.example.com/rss.xml")
-            Assert.Contains("お知らせ2の本文。", frm.txtAozora.Text)
-            Assert.StartsWith("見本ニュース", frm.txtTitle.Text)
-        End Using
+    Public Sub HtmlWithAnUnclosedMetaTagIsRead()
+        Dim f As String = Path.Combine(MakeFolder({}), "t.html")
+        File.WriteAllText(f, "<html><body><p>text</p>" & vbLf & "<meta charset=""utf-8""")
+        Dim t = Threading.Tasks.Task.Run(Function() New CTextAozora().ReadHtml(Nothing, f, "", Nothing, Nothing))
+        Assert.True(t.Wait(10000))
     End Sub
 
     <Fact>
