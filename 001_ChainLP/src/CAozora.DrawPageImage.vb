@@ -1062,7 +1062,7 @@ Partial Public Class CAozora
             ' 12 gives "-12-". Pages numbered 0 or below get none.
             If Parent.Text_ShowNombre = True And Nombre > 0 Then
                 Dim cText As String = "-" & Nombre & "-"
-                Dim sz As SizeF = g.MeasureString(cText, Parent.RubiFont)
+                Dim sz As SizeF = If(g Is Nothing, TextRenderer.MeasureText(cText, Parent.RubiFont), g.MeasureString(cText, Parent.RubiFont))
                 AoDrawString(g, cText, Parent.RubiFont, brush_fore, (Parent.PageWidth - sz.Width) / 2, Parent.PageHeight - sz.Height, False, Nothing, 0, 0)
             End If
 

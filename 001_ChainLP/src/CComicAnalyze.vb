@@ -801,13 +801,15 @@ Public Class CComicAnalyze
         Dim cg As Graphics
         Dim b As Bitmap = Nothing
         Try
-            b = System.Drawing.Image.FromStream(fs)
+            Using img As System.Drawing.Image = System.Drawing.Image.FromStream(fs)
+                b = New Bitmap(img)
+            End Using
             IsLoad = True
         Catch ex As Exception
             IsLoad = False
         End Try
-        ' The decoded bitmap stays valid after this point, because it is only disposed after being
-        ' redrawn.
+        ' b is a copy that does not read from fs, so it stays valid after fs is closed. It is
+        ' disposed after being redrawn.
         fs.Close()
         fs.Dispose()
         If IsLoad = False Then Return False

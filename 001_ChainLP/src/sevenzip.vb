@@ -42,19 +42,19 @@ Public Class SevenZip
 
     ' アーカイブから取り出す
     <DllImport("7-ZIP32.DLL", EntryPoint:="SevenZip", CharSet:=CharSet.Ansi)> _
-    Public Shared Function SevenZipExtract(hwnd As IntPtr, ByVal szCmdLine As String, ByVal szOutput As String, dwSize As Integer) As Integer
+    Public Shared Function SevenZipExtract(hwnd As IntPtr, ByVal szCmdLine As String, ByVal szOutput As System.Text.StringBuilder, dwSize As Integer) As Integer
 
     End Function
 
     ' ファイルをアーカイブに格納する
     <DllImport("7-ZIP32.DLL", CharSet:=CharSet.Ansi)> _
-    Public Shared Function SevenZip(hWnd As IntPtr, ByVal szCmdLine As String, szOutput As String, dwSize As Integer) As Integer
+    Public Shared Function SevenZip(hWnd As IntPtr, ByVal szCmdLine As String, szOutput As System.Text.StringBuilder, dwSize As Integer) As Integer
 
     End Function
 
     ' アーカイブしながらフォルダを作成する
     <DllImport("7-ZIP32.DLL", EntryPoint:="SevenZip", CharSet:=CharSet.Ansi)> _
-    Public Shared Function SevenZipCreateFolder(hwnd As IntPtr, ByVal szCmdLine As String, szOutput As String, dwSize As Integer) As Integer
+    Public Shared Function SevenZipCreateFolder(hwnd As IntPtr, ByVal szCmdLine As String, szOutput As System.Text.StringBuilder, dwSize As Integer) As Integer
     End Function
 
     ''' <summary>
