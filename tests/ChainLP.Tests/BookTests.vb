@@ -72,11 +72,12 @@ Public Class BookTests
             bBatch = False
         End Try
         If oldVersion Then
-            Dim b As List(Of Byte) = File.ReadAllBytes(book).ToList
-            Dim shift As Integer = 6 + BitConverter.ToInt32(b.ToArray, 80)
-            b.RemoveRange(84 + BitConverter.ToUInt16(b.ToArray, 76), shift - 6)
+            Dim a() As Byte = File.ReadAllBytes(book)
+            Dim shift As Integer = 6 + BitConverter.ToInt32(a, 80)
+            Dim b As List(Of Byte) = a.ToList
+            b.RemoveRange(84 + BitConverter.ToUInt16(a, 76), shift - 6)
             b.RemoveRange(78, 6)
-            Dim a() As Byte = b.ToArray
+            a = b.ToArray
             BitConverter.GetBytes(CUShort(799)).CopyTo(a, 8)
             Dim index As Integer = CInt(BitConverter.ToInt64(a, 24)) - shift
             BitConverter.GetBytes(CLng(index)).CopyTo(a, 24)
